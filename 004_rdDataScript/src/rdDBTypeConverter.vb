@@ -1,0 +1,70 @@
+Public Class rdDBTypeConverter
+    Private m_sMSSQLServerDataTypes(22) As String
+
+    Private m_sDataType(1, 1) As String
+
+    Public Sub New()
+        Dim index As Integer
+        Dim upbound As Integer
+        upbound = 22
+        ' Rows are indexed by destination database type and columns by the position of the source
+        ' type name, so both tables must keep the same slot order.
+        ReDim m_sDataType(10, upbound)
+        m_sMSSQLServerDataTypes(0) = "bigint"
+        m_sMSSQLServerDataTypes(19) = "binary"
+        m_sMSSQLServerDataTypes(4) = "bit"
+        m_sMSSQLServerDataTypes(13) = "char"
+        m_sMSSQLServerDataTypes(11) = "datetime"
+        m_sMSSQLServerDataTypes(5) = "decimal"
+        m_sMSSQLServerDataTypes(9) = "float"
+        m_sMSSQLServerDataTypes(21) = "image"
+        m_sMSSQLServerDataTypes(1) = "int"
+        m_sMSSQLServerDataTypes(7) = "money"
+        m_sMSSQLServerDataTypes(16) = "nchar"
+        m_sMSSQLServerDataTypes(18) = "ntext"
+        m_sMSSQLServerDataTypes(6) = "numeric"
+        m_sMSSQLServerDataTypes(17) = "nvarchar"
+        m_sMSSQLServerDataTypes(10) = "real"
+        m_sMSSQLServerDataTypes(12) = "smalldatetime"
+        m_sMSSQLServerDataTypes(2) = "smallint"
+        m_sMSSQLServerDataTypes(8) = "smallmoney"
+        m_sMSSQLServerDataTypes(15) = "text"
+        m_sMSSQLServerDataTypes(3) = "tinyint"
+        m_sMSSQLServerDataTypes(20) = "varbinary"
+        m_sMSSQLServerDataTypes(14) = "varchar"
+        For index = 0 To 21
+            m_sDataType(2, index) = m_sMSSQLServerDataTypes(index)
+        Next index
+    End Sub
+
+    Public Function convertType(ByVal eSrcDatabaseType As rdAdoDB.rdDatabaseType, ByVal sSrcType As String, ByVal eDestDatabaseType As rdAdoDB.rdDatabaseType) As String
+
+        Dim bFound As Boolean
+        Dim i As Integer
+        Dim iPosition As Integer = 0
+        ' Unsupported source or destination types return Nothing rather than raising an error.
+        If eSrcDatabaseType <> rdAdoDB.rdDatabaseType.rdMSSqlServer Then Return vbNullString
+        If (eDestDatabaseType <> rdAdoDB.rdDatabaseType.rdMSSqlServer) And (eDestDatabaseType <> rdAdoDB.rdDatabaseType.rdMSSqlServer7) Then Return vbNullString
+
+        bFound = False
+        Select Case eSrcDatabaseType
+            Case rdAdoDB.rdDatabaseType.rdMSSqlServer
+                i = 0
+                Do While i <= 21
+                    ' The comparison is case-sensitive, so "INT" finds no match. A Nothing
+                    ' sSrcType also finds no match.
+                    If String.Compare(sSrcType, m_sMSSQLServerDataTypes(i)) = 0 Then
+                        bFound = True
+                        iPosition = i
+                    End If
+                    i = i + 1
+                Loop
+
+
+        End Select
+        If Not bFound Then Return vbNullString
+        ' The destination enum value is used directly as the row index. Only row 2 is filled, so
+        ' any other row yields Nothing.
+        Return m_sDataType(eDestDatabaseType, iPosition)
+    End Function
+End Class

@@ -1,0 +1,10 @@
+Imports System.Data.Common
+
+''' <summary>
+''' Plain field holder; nothing here validates, orders or deduplicates step numbers.
+''' </summary>
+Public Class rdScriptStep
+	Public m_iStepNum As Integer
+	Public m_sCommand As String
+	Public m_sScript As String
+End Class
