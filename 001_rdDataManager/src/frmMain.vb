@@ -85,7 +85,7 @@ Public Class frmMain
 
             If xRegistryKey Is Nothing Then
                 sFullKey = (m_xMessageManager.GetString("ERROR_510") & sKey)
-                logMessage(sFullKey, rdMessageLog.rdLogLevel.L_ERROR)
+                logMessage(sFullKey, rdMessageLog.rdLogLevel.rdLogLevelError)
 
                 MessageBox.Show(sFullKey, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
@@ -123,28 +123,28 @@ Public Class frmMain
 
         Catch e As UnauthorizedAccessException
             sFullKey = (m_xMessageManager.GetString("ERROR_515") & sKey)
-            logMessage(sFullKey, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sFullKey, rdMessageLog.rdLogLevel.rdLogLevelError)
 
             MessageBox.Show(sFullKey, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
             Return False
         Catch e As ArgumentException
             sFullKey = (m_xMessageManager.GetString("ERROR_510") & sKey)
-            logMessage(sFullKey, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sFullKey, rdMessageLog.rdLogLevel.rdLogLevelError)
 
             MessageBox.Show(sFullKey, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
             Return False
         Catch e As ArgumentNullException
             sFullKey = (m_xMessageManager.GetString("ERROR_510") & sKey)
-            logMessage(sFullKey, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sFullKey, rdMessageLog.rdLogLevel.rdLogLevelError)
 
             MessageBox.Show(sFullKey, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
             Return False
         Catch e As System.Security.SecurityException
             sFullKey = (m_xMessageManager.GetString("ERROR_515"))
-            logMessage(sFullKey, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sFullKey, rdMessageLog.rdLogLevel.rdLogLevelError)
 
             MessageBox.Show(sFullKey, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
@@ -170,7 +170,7 @@ Public Class frmMain
 
             If xRegistryKey Is Nothing Then
                 sErrorMessage = (m_xMessageManager.GetString("ERROR_510") & sKey)
-                logMessage(sErrorMessage, rdMessageLog.rdLogLevel.L_ERROR)
+                logMessage(sErrorMessage, rdMessageLog.rdLogLevel.rdLogLevelError)
 
                 MessageBox.Show(sErrorMessage, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
@@ -183,7 +183,7 @@ Public Class frmMain
                 sVersion = Trim(sValue)
             Else
                 sErrorMessage = (m_xMessageManager.GetString("ERROR_511") & sKey)
-                logMessage(sErrorMessage, rdMessageLog.rdLogLevel.L_ERROR)
+                logMessage(sErrorMessage, rdMessageLog.rdLogLevel.rdLogLevelError)
 
                 MessageBox.Show(sErrorMessage, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
@@ -196,7 +196,7 @@ Public Class frmMain
                 sInstallKey = Trim(sValue)
             Else
                 sErrorMessage = (m_xMessageManager.GetString("ERROR_511") & sKey)
-                logMessage(sErrorMessage, rdMessageLog.rdLogLevel.L_ERROR)
+                logMessage(sErrorMessage, rdMessageLog.rdLogLevel.rdLogLevelError)
 
                 MessageBox.Show(sErrorMessage, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
@@ -210,7 +210,7 @@ Public Class frmMain
                 sRegistrationName = Trim(sValue)
             Else
                 sErrorMessage = (m_xMessageManager.GetString("ERROR_511") & sKey)
-                logMessage(sErrorMessage, rdMessageLog.rdLogLevel.L_ERROR)
+                logMessage(sErrorMessage, rdMessageLog.rdLogLevel.rdLogLevelError)
 
                 MessageBox.Show(sErrorMessage, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
@@ -223,7 +223,7 @@ Public Class frmMain
                 sRegistrationCompany = Trim(sValue)
             Else
                 sErrorMessage = (m_xMessageManager.GetString("ERROR_511") & sKey)
-                logMessage(sErrorMessage, rdMessageLog.rdLogLevel.L_ERROR)
+                logMessage(sErrorMessage, rdMessageLog.rdLogLevel.rdLogLevelError)
 
                 MessageBox.Show(sErrorMessage, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
@@ -236,7 +236,7 @@ Public Class frmMain
                 sRegistrationKey = Trim(sValue)
             Else
                 sErrorMessage = (m_xMessageManager.GetString("ERROR_511") & sKey)
-                logMessage(sErrorMessage, rdMessageLog.rdLogLevel.L_ERROR)
+                logMessage(sErrorMessage, rdMessageLog.rdLogLevel.rdLogLevelError)
 
                 MessageBox.Show(sErrorMessage, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
@@ -247,21 +247,21 @@ Public Class frmMain
 
         Catch e As ArgumentException
             sErrorMessage = (m_xMessageManager.GetString("ERROR_510") & sKey)
-            logMessage(sErrorMessage, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sErrorMessage, rdMessageLog.rdLogLevel.rdLogLevelError)
 
             MessageBox.Show(sErrorMessage, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
             Return False
         Catch e As ArgumentNullException
             sErrorMessage = (m_xMessageManager.GetString("ERROR_510") & sKey)
-            logMessage(sErrorMessage, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sErrorMessage, rdMessageLog.rdLogLevel.rdLogLevelError)
 
             MessageBox.Show(sErrorMessage, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
             Return False
         Catch e As System.Security.SecurityException
             sErrorMessage = (m_xMessageManager.GetString("ERROR_515"))
-            logMessage(sErrorMessage, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sErrorMessage, rdMessageLog.rdLogLevel.rdLogLevelError)
 
             MessageBox.Show(sErrorMessage, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
@@ -297,7 +297,7 @@ Public Class frmMain
             m_xLogoManager = New System.Resources.ResourceManager("rdDataManager.logo.us", Me.GetType().Assembly)
         Catch ex As Exception
             sFullKey = "Unable to load resource file."
-            logMessage(sFullKey, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sFullKey, rdMessageLog.rdLogLevel.rdLogLevelError)
 
             MessageBox.Show(sFullKey, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
@@ -350,7 +350,7 @@ Public Class frmMain
 
             If dNow > dInstallDate.AddDays(30) Then
                 sFullKey = m_xMessageManager.GetString("ERROR_520")
-                logMessage(sFullKey, rdMessageLog.rdLogLevel.L_ERROR)
+                logMessage(sFullKey, rdMessageLog.rdLogLevel.rdLogLevelError)
 
                 MessageBox.Show(sFullKey, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
@@ -373,15 +373,15 @@ Public Class frmMain
         bRetValue = m_messageLog.open("./rdDataManager.log")
         If Not bRetValue Then
             sFullKey = m_xMessageManager.GetString("ERROR_200")
-            logMessage(sFullKey, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sFullKey, rdMessageLog.rdLogLevel.rdLogLevelError)
 
             MessageBox.Show(sFullKey, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
             m_messageLog = Nothing
         End If
 
-        m_messageLog.setLogLevel(rdMessageLog.rdLogLevel.L_DEBUG)
-        m_messageLog.setTimeStampFormat(rdMessageLog.rdTimeStampFormat.LT_MEDIUM)
+        m_messageLog.setLogLevel(rdMessageLog.rdLogLevel.rdLogLevelDebug)
+        m_messageLog.setTimeStampFormat(rdMessageLog.rdTimeStampFormat.rdTimeStampShortFormat)
 
         m_sCurrentDirectory = Directory.GetCurrentDirectory()
 
@@ -399,7 +399,7 @@ Public Class frmMain
         Catch ex As System.Data.OleDb.OleDbException
             ' Error connecting to database
             sFullKey = m_xMessageManager.GetString("ERROR_310") & sValue & vbCrLf & ex.Message
-            logMessage(sFullKey, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sFullKey, rdMessageLog.rdLogLevel.rdLogLevelError)
 
             MessageBox.Show(sFullKey, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
@@ -407,21 +407,21 @@ Public Class frmMain
         Catch ex As InvalidOperationException
             ' Connection already open
             sFullKey = m_xMessageManager.GetString("ERROR_305")
-            m_messageLog.addMessage(sFullKey, rdMessageLog.rdLogLevel.L_DEBUG)
+            m_messageLog.addMessage(sFullKey, rdMessageLog.rdLogLevel.rdLogLevelDebug)
         Catch ex As ArgumentException
             sFullKey = ex.Message
-            logMessage(sFullKey, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sFullKey, rdMessageLog.rdLogLevel.rdLogLevelError)
 
             MessageBox.Show(sFullKey, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
         End Try
 
         ' Success
-        m_messageLog.addMessage(m_xMessageManager.GetString("MESSAGE_100") & sValue, rdMessageLog.rdLogLevel.L_DEBUG)
+        m_messageLog.addMessage(m_xMessageManager.GetString("MESSAGE_100") & sValue, rdMessageLog.rdLogLevel.rdLogLevelDebug)
 
         ' The editor gets the database type and connect string before its scriptList is read
         ' below.
-        rdScriptEdit.managementDatabaseType = rdDatabaseType.DT_MSACCESS
+        rdScriptEdit.managementDatabaseType = rdDatabaseType.MSAccess
         rdScriptEdit.managementConnectString = m_sManagementConnectString
 
         nScriptCount = rdScriptEdit.scriptList.Count
@@ -435,7 +435,7 @@ Public Class frmMain
 
         rdScriptEdit.Refresh()
 
-        m_messageLog.addMessage(m_xMessageManager.GetString("MESSAGE_110"), rdMessageLog.rdLogLevel.L_DEBUG)
+        m_messageLog.addMessage(m_xMessageManager.GetString("MESSAGE_110"), rdMessageLog.rdLogLevel.rdLogLevelDebug)
 
         fSplash.ShowDialog()
 
@@ -468,6 +468,7 @@ Public Class frmMain
     ''' Closing the main window ends the whole application.
     ''' </summary>
     Private Sub frmMain_Closed(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+        RemoveHandler MyBase.Closing, AddressOf frmMain_Closed
         Application.Exit()
     End Sub
 
@@ -490,7 +491,7 @@ Public Class frmMain
         ' Names that are blank or only whitespace are rejected before createNewScript is called.
         If Trim(sScript) = "" Then
             sMsg = m_xMessageManager.GetString("ERROR_105")
-            logMessage(sMsg, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sMsg, rdMessageLog.rdLogLevel.rdLogLevelError)
 
             MessageBox.Show(sMsg, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
             Exit Sub
@@ -500,7 +501,7 @@ Public Class frmMain
 
         If Not bRetVal Then
             sMsg = m_xMessageManager.GetString("ERROR_311")
-            logMessage(sMsg, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sMsg, rdMessageLog.rdLogLevel.rdLogLevelError)
 
             MessageBox.Show(sMsg, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
         Else
@@ -531,7 +532,7 @@ Public Class frmMain
         sScriptName = rdScriptEdit.currentScript
         If Not rdScriptEdit.deleteCurrentScript() Then
             sMsg = m_xMessageManager.GetString("ERROR_312") & sScriptName
-            logMessage(sMsg, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sMsg, rdMessageLog.rdLogLevel.rdLogLevelError)
 
             MessageBox.Show(sMsg, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
@@ -573,7 +574,7 @@ Public Class frmMain
         ' An empty file name is treated as no selection and ends the import.
         If Trim(sFile) = "" Then
             sMsg = m_xMessageManager.GetString("ERROR_111")
-            logMessage(sMsg, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sMsg, rdMessageLog.rdLogLevel.rdLogLevelError)
             MessageBox.Show(sMsg, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
             Exit Sub
         End If
@@ -593,12 +594,12 @@ Public Class frmMain
             sMsg = m_xMessageManager.GetString("MESSAGE_205")
 
             MessageBox.Show(sMsg, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
-            logMessage(sMsg, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sMsg, rdMessageLog.rdLogLevel.rdLogLevelError)
         Else
             sMsg = m_xMessageManager.GetString("MESSAGE_206")
 
             MessageBox.Show(sMsg, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-            logMessage(sMsg, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sMsg, rdMessageLog.rdLogLevel.rdLogLevelError)
         End If
 
     End Sub
@@ -613,7 +614,7 @@ Public Class frmMain
             sMsg = m_xMessageManager.GetString("ERROR_400")
 
             MessageBox.Show(sMsg, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-            logMessage(sMsg, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sMsg, rdMessageLog.rdLogLevel.rdLogLevelError)
 
             Exit Sub
         End If
@@ -634,12 +635,12 @@ Public Class frmMain
             sMsg = m_xMessageManager.GetString("MESSAGE_200")
 
             MessageBox.Show(sMsg, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
-            logMessage(sMsg, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sMsg, rdMessageLog.rdLogLevel.rdLogLevelError)
         Else
             sMsg = m_xMessageManager.GetString("MESSAGE_201")
 
             MessageBox.Show(sMsg, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-            logMessage(sMsg, rdMessageLog.rdLogLevel.L_ERROR)
+            logMessage(sMsg, rdMessageLog.rdLogLevel.rdLogLevelError)
         End If
 
     End Sub
@@ -685,7 +686,7 @@ Public Class frmMain
 
         fRegister.Icon = Icon
 
-        fRegister.ShowDialog()
+        fRegister.ShowDialog(Me)
 
 
     End Sub

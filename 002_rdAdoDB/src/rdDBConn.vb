@@ -1,6 +1,6 @@
 Imports System.Reflection
 Imports System.Data.OleDb
-Imports Microsoft.Data.Odbc
+Imports System.Data.Odbc
 Imports System.Data.SqlClient
 
 Imports rdMessageLog
@@ -49,7 +49,7 @@ Public Class rdDBConn
     Private Sub DisplaySqlErrors(ByVal myException As Object)
         For i As Integer = 0 To myException.Errors.Count - 1
             System.Diagnostics.Debug.WriteLine("Index #" & i & vbCr & "Error: " & myException.Errors(i).ToString() & vbCr)
-            addMessage("Index #" & i & vbCr & "Error: " & myException.Errors(i).ToString() & vbCr, rdLogLevel.L_ERROR)
+            addMessage("Index #" & i & vbCr & "Error: " & myException.Errors(i).ToString() & vbCr, rdLogLevel.rdLogLevelError)
         Next
 
     End Sub
@@ -83,7 +83,7 @@ Public Class rdDBConn
             Throw (oException.InnerException)
             'if the server is not started...
         Catch oException As InvalidOperationException
-            addMessage("Invalid Operation while opening database connection", rdLogLevel.L_ERROR)
+            addMessage("Invalid Operation while opening database connection", rdLogLevel.rdLogLevelError)
             open = False
         Catch oException As System.Data.SqlClient.SqlException
             DisplaySqlErrors(oException)
@@ -172,7 +172,7 @@ Public Class rdDBConn
             beginTransaction = True
 
         Catch oException As InvalidOperationException
-            addMessage("Invalid operation while trying to begin a transaction", rdLogLevel.L_ERROR)
+            addMessage("Invalid operation while trying to begin a transaction", rdLogLevel.rdLogLevelError)
             beginTransaction = False
         End Try
 
@@ -191,7 +191,7 @@ Public Class rdDBConn
             End If
             commitTransaction = True
         Catch oException As InvalidOperationException
-            addMessage("Invalid operation while trying to commit a transaction", rdLogLevel.L_ERROR)
+            addMessage("Invalid operation while trying to commit a transaction", rdLogLevel.rdLogLevelError)
             commitTransaction = False
         End Try
 
@@ -211,7 +211,7 @@ Public Class rdDBConn
             End If
             rollbackTransaction = True
         Catch oException As InvalidOperationException
-            addMessage("Invalid operation while trying to rollback a transaction", rdLogLevel.L_ERROR)
+            addMessage("Invalid operation while trying to rollback a transaction", rdLogLevel.rdLogLevelError)
             rollbackTransaction = False
         End Try
 

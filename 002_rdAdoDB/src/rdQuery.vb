@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports System.Data.OleDb
 Imports System.Data.SqlClient
-Imports Microsoft.Data.Odbc
+Imports System.Data.Odbc
 Imports rdMessageLog
 #Const CLASS_ID = 10
 
@@ -52,7 +52,7 @@ Public Class rdQuery
 
             xConn.addMessage("Index #" & i & ControlChars.Cr & _
                  "Error: " & myException.Errors(i).ToString() & ControlChars.Cr, _
-                 rdLogLevel.rdlKeyError)
+                 rdLogLevel.rdLogLevelError)
         Next
 
     End Sub
@@ -75,7 +75,7 @@ Public Class rdQuery
     Public Function execute(ByVal xConn As rdDBConn, _
            ByVal sMySQL As String, _
            ByRef xDataReader As Object, _
-           ByRef xSchema As rdQuerySchema) As Boolean
+           Optional ByRef xSchema As rdQuerySchema = Nothing) As Boolean
 
         Dim cmdSQL As Object
         Dim OleDb As Object = "System.Data.OleDb.OleDbConnection"
@@ -100,7 +100,7 @@ Public Class rdQuery
                 cmdSQL.Transaction = xConn.dbTransaction
             End If
             m_sMySQL = sMySQL
-            xConn.addMessage(sMySQL, rdLogLevel.rdlKeySub4)
+            xConn.addMessage(sMySQL, rdLogLevel.rdLogLevelSQL)
 
             If Not (xDataReader Is Nothing) Then
                 If xDataReader.IsClosed = False Then
@@ -152,7 +152,7 @@ Public Class rdQuery
                 cmdSQL.Transaction = xConn.dbTransaction
             End If
             m_sMySQL = sMySQL
-            xConn.addMessage(sMySQL, rdLogLevel.rdlKeySub4)
+            xConn.addMessage(sMySQL, rdLogLevel.rdLogLevelSQL)
 
             iRecordsAffected = cmdSQL.ExecuteNonQuery()
 

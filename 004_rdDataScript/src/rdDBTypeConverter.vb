@@ -43,12 +43,12 @@ Public Class rdDBTypeConverter
         Dim i As Integer
         Dim iPosition As Integer = 0
         ' Unsupported source or destination types return Nothing rather than raising an error.
-        If eSrcDatabaseType <> rdAdoDB.rdDatabaseType.rdMSSqlServer Then Return vbNullString
-        If (eDestDatabaseType <> rdAdoDB.rdDatabaseType.rdMSSqlServer) And (eDestDatabaseType <> rdAdoDB.rdDatabaseType.rdMSSqlServer7) Then Return vbNullString
+        If eSrcDatabaseType <> rdAdoDB.rdDatabaseType.MSSQLServer Then Return vbNullString
+        If (eDestDatabaseType <> rdAdoDB.rdDatabaseType.MSSQLServer) And (eDestDatabaseType <> rdAdoDB.rdDatabaseType.MSSQLServer_NET) Then Return vbNullString
 
         bFound = False
         Select Case eSrcDatabaseType
-            Case rdAdoDB.rdDatabaseType.rdMSSqlServer
+            Case rdAdoDB.rdDatabaseType.MSSQLServer
                 i = 0
                 Do While i <= 21
                     ' The comparison is case-sensitive, so "INT" finds no match. A Nothing

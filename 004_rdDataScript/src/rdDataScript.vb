@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports rdAdoDB
 Imports rdMessageLog
-Imports Microsoft.Data.Odbc
+Imports System.Data.Odbc
 
 Public Class rdDataScript
 	Inherits System.Windows.Forms.UserControl
@@ -193,7 +193,7 @@ Public Class rdDataScript
 		Dim xScriptStep As New rdScriptStep
 		
 		xScriptStep.m_iStepNum = 1
-		xScriptStep.m_sCommand = m_xScriptLoader.get_scriptCommands(0)
+		xScriptStep.m_sCommand = m_xScriptLoader.scriptCommands(0)
 		xScriptStep.m_sScript = "Blank Step"
 		
 		' In an empty script the new step is always step 1, whatever iStep is.
@@ -219,14 +219,14 @@ Public Class rdDataScript
 	Public Function loadScript(ByVal sScriptName As String) As Boolean
 		Dim bResult As Boolean
 		
-		' The connection is created on demand and is opened with rdSQLServerNative if it is
+		' The connection is created on demand and is opened with the management database type if it is
 		' not already open.
 		If m_xDBConn Is Nothing Then
 			createDBConn()
 		End If
 		
 		If m_xDBConn.isOpen = False Then
-			bResult = m_xDBConn.open(m_sManagementConnectString, rdAdoDB.rdDatabaseType.rdSQLServerNative)
+			bResult = m_xDBConn.open(m_sManagementConnectString, m_eManagementDatabaseType)
 		End If
 		
 		bResult = m_xScriptLoader.loadScript(CType(m_xDBConn, rdAdoDB.rdDBConn), sScriptName)
@@ -241,7 +241,7 @@ Public Class rdDataScript
 	Public Function loadScriptList() As Boolean
 		If m_xDBConn.isOpen = False Then
 			createDBConn()
-			m_xDBConn.open(m_sManagementConnectString, rdAdoDB.rdDatabaseType.rdSQLServerNative)
+			m_xDBConn.open(m_sManagementConnectString, m_eManagementDatabaseType)
 		End If
 		
 		If Not (m_xScriptLoader.loadScriptList(CType(m_xDBConn, rdAdoDB.rdDBConn))) Then
@@ -350,7 +350,7 @@ Public Class rdDataScript
 		cbCommand.Items.Clear()
 		' The command list is filled from loader commands 0 through 15.
 		For iCt1 = 0 To 15
-			cbCommand.Items.Add(m_xScriptLoader.get_scriptCommands(iCt1))
+			cbCommand.Items.Add(m_xScriptLoader.scriptCommands(iCt1))
 		Next 
 		
 		' Editing stays disabled until displayStep shows a valid step.

@@ -889,7 +889,7 @@ Public Class rdScriptLoader
                 MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOleException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 processCOPY_DATA = False
                 Exit Function
-            Catch xOdbcException As Microsoft.Data.Odbc.OdbcException
+            Catch xOdbcException As System.Data.Odbc.OdbcException
                 Debug.Write(xOdbcException.Message)
                 MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOdbcException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 processCOPY_DATA = False
@@ -979,7 +979,7 @@ Public Class rdScriptLoader
                 MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOleException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 processDROP_TABLE = False
             End If
-        Catch xOdbcException As Microsoft.Data.Odbc.OdbcException
+        Catch xOdbcException As System.Data.Odbc.OdbcException
             Dim iIndex As Integer
             iIndex = 0
             ' Only the first ODBC error is examined, because both branches leave the function. If
@@ -1070,7 +1070,7 @@ Public Class rdScriptLoader
         Catch xException As System.Data.OleDb.OleDbException
             Debug.Write(xException.Message)
             bExists = False
-        Catch xException As Microsoft.Data.Odbc.OdbcException
+        Catch xException As System.Data.Odbc.OdbcException
             Debug.Write(xException.Message)
             bExists = False
         End Try
@@ -1101,7 +1101,7 @@ Public Class rdScriptLoader
             Debug.Write(xOleException.Message)
             MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOleException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processCREATE_TABLE = False
-        Catch xOdbcException As Microsoft.Data.Odbc.OdbcException
+        Catch xOdbcException As System.Data.Odbc.OdbcException
             Debug.Write(xOdbcException.Message)
             MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOdbcException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processCREATE_TABLE = False
@@ -1178,7 +1178,7 @@ Public Class rdScriptLoader
             Debug.Write(xOleException.Message)
             MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOleException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processDROP_DATABASE = False
-        Catch xOdbcException As Microsoft.Data.Odbc.OdbcException
+        Catch xOdbcException As System.Data.Odbc.OdbcException
             Debug.Write(xOdbcException.Message)
             MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOdbcException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processDROP_DATABASE = False
@@ -1248,7 +1248,7 @@ Public Class rdScriptLoader
             Debug.Write(xOleException.Message)
             MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOleException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processCREATE_DATABASE = False
-        Catch xOdbcException As Microsoft.Data.Odbc.OdbcException
+        Catch xOdbcException As System.Data.Odbc.OdbcException
             Debug.Write(xOdbcException.Message)
             MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOdbcException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processCREATE_DATABASE = False
@@ -1556,7 +1556,7 @@ Public Class rdScriptLoader
             If IsNothing(xStreamSchema) = False Then xStreamSchema.Close()
             processStepOUT_XML = False
             Exit Function
-        Catch xException As Microsoft.Data.Odbc.OdbcException
+        Catch xException As System.Data.Odbc.OdbcException
             ' execute failed, must be a programming error or an error in the SQL statement.
             sMsg = m_xErrorManager.GetString("ERROR_320") & xException.Message
             MessageBox.Show(sMsg, "errorMessages", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -1621,7 +1621,7 @@ Public Class rdScriptLoader
             If IsNothing(xStreamSchema) = False Then xStreamSchema.Close()
             processStepOUT_XML = False
             Exit Function
-        Catch xException As Microsoft.Data.Odbc.OdbcException
+        Catch xException As System.Data.Odbc.OdbcException
             sProgramError = m_xErrorManager.GetString("ERROR_101") & xException.Message
             MessageBox.Show(sProgramError, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             System.Diagnostics.Debug.WriteLine(sProgramError)
@@ -1876,7 +1876,7 @@ Public Class rdScriptLoader
                 MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOleException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 processStepROLLBACK_TRANS = False
                 Exit Function
-            Catch xOdbcException As Microsoft.Data.Odbc.OdbcException
+            Catch xOdbcException As System.Data.Odbc.OdbcException
                 Debug.Write(xOdbcException.Message)
                 MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOdbcException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 processStepROLLBACK_TRANS = False
@@ -1984,7 +1984,7 @@ Public Class rdScriptLoader
                 MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOleException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 processStepCOMMIT_TRANS = False
                 Exit Function
-            Catch xOdbcException As Microsoft.Data.Odbc.OdbcException
+            Catch xOdbcException As System.Data.Odbc.OdbcException
                 Debug.Write(xOdbcException.Message)
                 MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOdbcException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 processStepCOMMIT_TRANS = False
@@ -2087,7 +2087,7 @@ Public Class rdScriptLoader
                 MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOleException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 processStepBEGIN_TRANS = False
                 Exit Function
-            Catch xOdbcException As Microsoft.Data.Odbc.OdbcException
+            Catch xOdbcException As System.Data.Odbc.OdbcException
                 Debug.Write(xOdbcException.Message)
                 MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOdbcException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 processStepBEGIN_TRANS = False
@@ -2188,7 +2188,7 @@ Public Class rdScriptLoader
             Debug.Write(xOleException.Message)
             MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOleException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processStepSQL = False
-        Catch xOdbcException As Microsoft.Data.Odbc.OdbcException
+        Catch xOdbcException As System.Data.Odbc.OdbcException
             Debug.Write(xOdbcException.Message)
             MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOdbcException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processStepSQL = False
@@ -2306,7 +2306,7 @@ Public Class rdScriptLoader
         End If
 
         ' if the database type was Access, then we need to create a new database
-        If dbType = rdAdoDB.rdDatabaseType.DbType_Access Then
+        If dbType = rdAdoDB.rdDatabaseType.MSAccess Then
             ' create an instance of the olebb connection object so that we can
             ' separate the data source from the rest of the text, this must be a 
             ' connection to the file...
@@ -2373,7 +2373,7 @@ Public Class rdScriptLoader
             MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOleException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processStepDBCONN = False
             Exit Function
-        Catch xOdbcException As Microsoft.Data.Odbc.OdbcException
+        Catch xOdbcException As System.Data.Odbc.OdbcException
             Debug.Write(xOdbcException.Message)
             MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xOdbcException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processStepDBCONN = False
