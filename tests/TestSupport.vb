@@ -119,6 +119,10 @@ Friend Class DialogAnswerer
     Private ReadOnly m_xAnswers As New Queue(Of Object)
     Private ReadOnly m_xAnswered As New List(Of Form)
     Friend ReadOnly Shown As New List(Of String)
+    ''' <summary>
+    ''' Also writes what each dialog said to the console, for a parent process to read.
+    ''' </summary>
+    Friend Echo As Boolean
 
     Friend Sub New(ParamArray xAnswers() As Object)
         For Each xAnswer As Object In xAnswers
@@ -129,11 +133,14 @@ Friend Class DialogAnswerer
     End Sub
 
     Private Sub answer(ByVal sender As Object, ByVal e As EventArgs) Handles m_xTimer.Tick
+        ' A file dialog shows the same form each time it opens.
+        m_xAnswered.RemoveAll(Function(xForm) Not xForm.Visible)
         For Each xForm As Form In Application.OpenForms
             If xForm.Modal AndAlso xForm.Visible AndAlso Not m_xAnswered.Contains(xForm) Then
                 m_xAnswered.Add(xForm)
                 Dim xText As FieldInfo = xForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Shown.Add(If(xText Is Nothing, xForm.Text, CStr(xText.GetValue(xForm))))
+                If Echo Then Console.WriteLine("dialog: " & Shown(Shown.Count - 1))
                 Dim xAnswer As Object = If(m_xAnswers.Count > 0, m_xAnswers.Dequeue(), DialogResult.Cancel)
                 If TypeOf xAnswer Is DialogResult Then
                     xForm.DialogResult = CType(xAnswer, DialogResult)

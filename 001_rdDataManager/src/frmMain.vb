@@ -301,13 +301,13 @@ Public Class frmMain
 
             MessageBox.Show(sFullKey, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
-            Application.Exit()
+            End
         End Try
 
         bRetValue = readRegistryKeys()
 
         If Not bRetValue Then
-            Application.Exit()
+            End
         End If
 
 
@@ -354,7 +354,7 @@ Public Class frmMain
 
                 MessageBox.Show(sFullKey, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
-                Application.Exit()
+                End
             Else
                 dEval = dNow.Subtract(dInstallDate)
                 ' dEval.Days counts only whole days. For example, 12 days and 5 hours after
