@@ -34,13 +34,4 @@ Public Class CoreTests
         Assert.Equal("0x00FF10", xQuery.prepData(New Byte() {0, 255, 16}))
     End Sub
 
-    ''' <summary>
-    ''' Reads a file that another writer still holds open.
-    ''' </summary>
-    Friend Shared Function ReadShared(ByVal sFile As String) As String()
-        Using xReader As New StreamReader(New FileStream(sFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
-            Return xReader.ReadToEnd().Split(New String() {vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
-        End Using
-    End Function
-
 End Class

@@ -79,7 +79,7 @@ Public Class MainFormTests
             Assert.Equal({"Enterprise Data Manager", "Version 1.0", "Ann" & vbCrLf & "Acme", "Evaluatoin period: 30 days are left."}, m_sLabels)
             Assert.Equal(Date.Today, CDate(registryValue("InstallKey")).Date)
             Assert.Equal({"alpha"}, xMain.cbScripts.Items.Cast(Of String)())
-            Assert.EndsWith("= The script list was loaded.", CoreTests.ReadShared(Path.Combine(m_sDir, "rdDataManager.log")).Last())
+            Assert.EndsWith("= The script list was loaded.", ReadShared(Path.Combine(m_sDir, "rdDataManager.log")).Last())
         End Using
         NewWorkDir()    ' a program of its own, whose log is free
         install(DateTime.Now.AddDays(-10).ToString())

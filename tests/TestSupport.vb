@@ -104,6 +104,16 @@ Friend Module TestSupport
         xOnClick.Invoke(xEdit.toolBar, New Object() {New ToolBarButtonClickEventArgs(xEdit.toolBar.Buttons(iButton))})
     End Sub
 
+
+    ''' <summary>
+    ''' Reads a file that another writer still holds open.
+    ''' </summary>
+    Friend Function ReadShared(ByVal sFile As String) As String()
+        Using xReader As New StreamReader(New FileStream(sFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+            Return xReader.ReadToEnd().Split(New String() {vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        End Using
+    End Function
+
 End Module
 
 ''' <summary>
