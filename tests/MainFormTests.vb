@@ -199,4 +199,41 @@ Public Class MainFormTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub StartUpLayoutFollowsTheWindowWidth()
+        install("")
+        Using xMain As rdDataManager.frmMain = start()
+            For Each nWider As Integer In {0, 100}
+                xMain.Width += nWider
+                Assert.Equal({xMain.Width - 8, xMain.Width - 28, xMain.Width - 4},
+                             {xMain.gbAvailableScripts.Width, xMain.cbScripts.Width, xMain.rdScriptEdit.Width})
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TechnicalSupportWebsiteHandsTheAddressToTheDesktopOpener()
+        install("")
+        ' A recording xdg-open of the test's own, first on PATH.
+        Dim sOpener As String = Path.Combine(m_sDir, "xdg-open")
+        Dim sRecord As String = Path.Combine(m_sDir, "opened")
+        File.WriteAllText(sOpener, "#!/bin/sh" & vbLf & "echo ""$@"" > """ & sRecord & """" & vbLf)
+        Process.Start("chmod", "+x " & sOpener).WaitForExit()
+        Dim sPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", m_sDir & ":" & sPath)
+        Try
+            Using xMain As rdDataManager.frmMain = start()
+                xMain.MenuItem15.PerformClick()
+                For i As Integer = 1 To 100
+                    If File.Exists(sRecord) AndAlso File.ReadAllText(sRecord) <> "" Then Exit For
+                    Threading.Thread.Sleep(100)
+                Next
+                Assert.Equal("http://www.briletix.com/support/services/", File.ReadAllText(sRecord).Trim())
+                Assert.True(xMain.Visible)
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("PATH", sPath)
+        End Try
+    End Sub
+
 End Class

@@ -433,6 +433,7 @@ Public Class frmMain
             Me.cbScripts.Items.Add(rdScriptEdit.scriptList(nScriptIndex))
         Next
 
+        frmMain_Resize(Me, e)
         rdScriptEdit.Refresh()
 
         m_messageLog.addMessage(m_xMessageManager.GetString("MESSAGE_110"), rdMessageLog.rdLogLevel.rdLogLevelDebug)
@@ -692,6 +693,6 @@ Public Class frmMain
     End Sub
 
     Private Sub MenuItem15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem15.Click
-        System.Diagnostics.Process.Start("http://www.briletix.com/support/services/")
+        System.Diagnostics.Process.Start("xdg-open", "http://www.briletix.com/support/services/")
     End Sub
 End Class
