@@ -56,6 +56,8 @@ Public Class rdDBConn
 
     Public Function open(ByVal sConnectString As String, ByVal eDatabaseType As rdDatabaseType) As Boolean
         Try
+            ' A connection that is still open is closed before it is replaced.
+            If isOpen() Then close()
             ' Access and OLEDB use OleDb. SQL Server 6.5, mysql, Oracle, Sybase and UNKNOWN go
             ' through ODBC. The two SQL Server values use SqlClient.
             If eDatabaseType = rdDatabaseType.MSAccess Or eDatabaseType = rdDatabaseType.OLEDB Then
@@ -100,9 +102,11 @@ Public Class rdDBConn
     End Function
 
     Public Sub close()
-        If m_xConn.State <> System.Data.ConnectionState.Closed Then
+        If Not m_xConn Is Nothing AndAlso m_xConn.State <> System.Data.ConnectionState.Closed Then
             m_xConn.Close()
         End If
+        ' A pending transaction ends with its connection.
+        m_xTransaction = Nothing
 
 
     End Sub
@@ -184,7 +188,7 @@ Public Class rdDBConn
         Try
 
             ' With no pending transaction this returns True without doing anything. Clearing the
-            ' field afterwards lets the next beginTransaction start a new one.
+            ' field afterwards, or after a failure, lets the next beginTransaction start a new one.
             If Not m_xTransaction Is Nothing Then
                 m_xTransaction.Commit()
                 m_xTransaction = Nothing
@@ -192,6 +196,7 @@ Public Class rdDBConn
             commitTransaction = True
         Catch oException As InvalidOperationException
             addMessage("Invalid operation while trying to commit a transaction", rdLogLevel.rdLogLevelError)
+            m_xTransaction = Nothing
             commitTransaction = False
         End Try
 
@@ -212,6 +217,7 @@ Public Class rdDBConn
             rollbackTransaction = True
         Catch oException As InvalidOperationException
             addMessage("Invalid operation while trying to rollback a transaction", rdLogLevel.rdLogLevelError)
+            m_xTransaction = Nothing
             rollbackTransaction = False
         End Try
 

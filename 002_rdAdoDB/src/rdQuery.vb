@@ -233,7 +233,8 @@ Public Class rdQuery
         ElseIf bIsString = True Then
             xValue = "'" & fixQuote(xData) & "'"
         ElseIf bIsDate = True Then
-            xValue = "'" & xData & "'"
+            ' Dates take one fixed form, whatever the machine's culture.
+            xValue = "'" & String.Format(Globalization.CultureInfo.InvariantCulture, If(TypeOf xData Is DateTime, "{0:yyyy-MM-dd HH:mm:ss}", "{0}"), xData) & "'"
         ElseIf bIsBinary = True Then
             lLength = xData.length
             xValue = "0x"

@@ -40,7 +40,7 @@ End Class
 Public Class rdMessageLog
   
   Private m_xMessages As New Collection
-  Private m_eLogLevel As rdLogLevel
+  Protected m_eLogLevel As rdLogLevel
   Private m_eTimeStampFormat As rdTimeStampFormat
 
   ' Methods
@@ -120,7 +120,8 @@ Public Class rdMessageFileLog
       sTheFileName = sFileName
     End If
     Try
-      ' CreateText replaces any existing file.
+      ' A file opened before is closed first. CreateText replaces any existing file.
+      close()
       m_fStreamWriter = File.CreateText(sTheFileName)
       m_eFileStatus = rdFileStatus.rdFileOpen
       Return True
@@ -128,12 +129,17 @@ Public Class rdMessageFileLog
     Catch ex As IOException
       Debug.WriteLine("An error occured: " & ex.Message)
       Return False
+    Catch ex As UnauthorizedAccessException
+      Debug.WriteLine("An error occured: " & ex.Message)
+      Return False
     End Try
   End Function
   
   Public Overrides Sub addMessage(ByVal sMsg As String, ByVal eLogLevel As rdLogLevel)
+    ' The set level applies as in rdMessageLog, and with no file that opens the message is dropped.
+    If eLogLevel < m_eLogLevel Then Exit Sub
     If Not Me.isOpen Then
-      Me.open(Nothing)
+      If Not Me.open(Nothing) Then Exit Sub
     End If
     Dim sTextOut As String
     sTextOut = Me.getTimeStamp & " = " & sMsg

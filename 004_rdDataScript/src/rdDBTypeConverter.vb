@@ -34,6 +34,7 @@ Public Class rdDBTypeConverter
         m_sMSSQLServerDataTypes(14) = "varchar"
         For index = 0 To 21
             m_sDataType(2, index) = m_sMSSQLServerDataTypes(index)
+            m_sDataType(rdAdoDB.rdDatabaseType.MSSQLServer_NET, index) = m_sMSSQLServerDataTypes(index)
         Next index
     End Sub
 
@@ -63,8 +64,8 @@ Public Class rdDBTypeConverter
 
         End Select
         If Not bFound Then Return vbNullString
-        ' The destination enum value is used directly as the row index. Only row 2 is filled, so
-        ' any other row yields Nothing.
+        ' The destination enum value is used directly as the row index. Rows 2 and 7, the two
+        ' accepted destinations, are filled.
         Return m_sDataType(eDestDatabaseType, iPosition)
     End Function
 End Class
