@@ -15,7 +15,7 @@ Public Class EditorTests
     Public Sub ListsLoadsAndCreatesScripts()
         StoreScript(m_sDir, "beta", "Message|b")
         StoreScript(m_sDir, "alpha", "Remark|first step", "Message|second")
-        Dim xEdit As rdDataScript.rdDataScript = NewEditor(m_sDir)
+        Dim xEdit As rdDataScript.rdDataScript = NewEditor(m_sDir, True)
         Assert.Equal({"alpha", "beta"}, xEdit.scriptList.Cast(Of String)())
 
         Assert.True(xEdit.loadScript("alpha"))
@@ -24,6 +24,9 @@ Public Class EditorTests
         Assert.True(xEdit.createNewScript("gamma"))
         Assert.Contains("gamma", xEdit.scriptList.Cast(Of String)())
         Assert.Equal({"gamma|1|REM|New Script: gamma"}, scriptRows("gamma"))
+        ' A name in the list already is refused, and nothing is stored.
+        Assert.False(xEdit.createNewScript("alpha"))
+        Assert.Equal(2, scriptRows("alpha").Count)
     End Sub
 
     <Fact>
@@ -44,6 +47,14 @@ Public Class EditorTests
         Assert.Equal("two", xEdit.tbScript.Text)
         ClickTool(xEdit, 12)    ' Save
         Assert.Equal({"alpha|1|Message|two", "alpha|2|Remark|Blank Step", "alpha|3|Message|three"}, scriptRows("alpha"))
+        ' Deleting the only step leaves nothing to edit.
+        StoreScript(m_sDir, "solo", "Remark|only")
+        xEdit.loadScript("solo")
+        Using xAnswers As New DialogAnswerer(DialogResult.Yes)
+            ClickTool(xEdit, 10)
+        End Using
+        Assert.False(xEdit.toolBar.Enabled)
+        Assert.Equal("", xEdit.tbScript.Text)
     End Sub
 
     <Fact>

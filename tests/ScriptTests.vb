@@ -43,6 +43,11 @@ Public Class ScriptTests
             execute(xAnswers, "s")
             Assert.Equal({"Go on?", "no", "yes"}, xAnswers.Shown)
         End Using
+        ' A jump back from the last step is taken too; here it leads to a step that fails.
+        Using xAnswers As New DialogAnswerer(DialogResult.Yes, DialogResult.OK)
+            execute(xAnswers, "back", "Goto|3", "SQL|x, SELECT 1", "Prompt|Back?, 2, 3")
+            Assert.Equal({"Back?", "There is no open connection named: x"}, xAnswers.Shown)
+        End Using
     End Sub
 
     <Fact>
@@ -110,6 +115,10 @@ Public Class ScriptTests
             Assert.StartsWith("Database error: ", xAnswers.Shown(0))
         End Using
         Assert.Empty(Rows(MariaDB, "SELECT * FROM t_fail"))
+        ' With no run yet there is nothing to roll back or close.
+        Dim xLoader As New rdDataScript.rdScriptLoader
+        Assert.True(xLoader.rollbackOpenTrans())
+        Assert.True(xLoader.closeOpenConnections())
     End Sub
 
     <Fact>

@@ -84,15 +84,16 @@ Friend Module TestSupport
 
     ''' <summary>
     ''' The editor control on a shown form, pointed at the management database as frmMain
-    ''' points it.
+    ''' points it: once the control has loaded, or with bBeforeLoad before.
     ''' </summary>
-    Friend Function NewEditor(ByVal sDir As String) As rdDataScript.rdDataScript
+    Friend Function NewEditor(ByVal sDir As String, Optional ByVal bBeforeLoad As Boolean = False) As rdDataScript.rdDataScript
         Dim xForm As New Form
         Dim xEdit As New rdDataScript.rdDataScript
         xForm.Controls.Add(xEdit)
-        xForm.Show()
+        If Not bBeforeLoad Then xForm.Show()
         xEdit.managementDatabaseType = rdAdoDB.rdDatabaseType.MSAccess
         xEdit.managementConnectString = JetConnectString(sDir & "\rdDataManager.mdb")
+        xForm.Show()
         Return xEdit
     End Function
 

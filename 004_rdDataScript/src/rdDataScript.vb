@@ -173,13 +173,14 @@ Public Class rdDataScript
 			Exit Function
 		End If
 		
-		' If the last step was deleted, the new last step becomes current. If no steps remain,
-		' the current step becomes 0. Otherwise the same number stays current, which now holds
-		' the following step.
-		If m_xScriptLoader.scriptSteps.Count < iStep Then
-			m_iCurrentScriptStep = m_xScriptLoader.scriptSteps.Count
-		ElseIf m_xScriptLoader.scriptSteps.Count < 1 Then 
+		' If no steps remain, the current step becomes 0 and editing stops. If the last step was
+		' deleted, the new last step becomes current. Otherwise the same number stays current,
+		' which now holds the following step.
+		If m_xScriptLoader.scriptSteps.Count < 1 Then
 			m_iCurrentScriptStep = 0
+			clearStep()
+		ElseIf m_xScriptLoader.scriptSteps.Count < iStep Then 
+			m_iCurrentScriptStep = m_xScriptLoader.scriptSteps.Count
 		Else
 			m_iCurrentScriptStep = iStep
 		End If
@@ -239,13 +240,17 @@ Public Class rdDataScript
 	End Function
 	
 	Public Function loadScriptList() As Boolean
-		If m_xDBConn.isOpen = False Then
+		' The host may set the connect string before Load has made the loader.
+		If m_xScriptLoader Is Nothing Then m_xScriptLoader = New rdScriptLoader
+		If m_xDBConn Is Nothing OrElse m_xDBConn.isOpen = False Then
 			createDBConn()
 			m_xDBConn.open(m_sManagementConnectString, m_eManagementDatabaseType)
 		End If
 		
 		If Not (m_xScriptLoader.loadScriptList(CType(m_xDBConn, rdAdoDB.rdDBConn))) Then
+			Exit Function
 		End If
+		loadScriptList = True
 	End Function
 	
 	Public Function deleteCurrentScript() As Boolean
@@ -338,9 +343,11 @@ Public Class rdDataScript
 		Dim bResult As Boolean
 		
 		' The connection and loader must exist before any other member that uses them is
-		' called.
-		createDBConn()
-		m_xScriptLoader = New rdScriptLoader
+		' called; loadScriptList may have made them already.
+		If m_xScriptLoader Is Nothing Then
+			createDBConn()
+			m_xScriptLoader = New rdScriptLoader
+		End If
 		
 		m_sCurrentScriptName = ""
 		If m_sCurrentScriptName.Length > 0 Then

@@ -39,7 +39,7 @@ Public Class rdScriptLoader
     Friend m_xErrorManager As System.Resources.ResourceManager
 
     'A list of open database connections
-    Private m_xConnList As Collection 'The list of open connections
+    Private m_xConnList As New Collection 'The list of open connections
     ''' <summary>
     ''' Once True, every Begin, Commit and Rollback step returns success without touching any
     ''' connection.
@@ -203,6 +203,7 @@ Public Class rdScriptLoader
         bRet = xQuery.executeAction(xConn, sSQL)
         If bRet = False Then
             xConn.rollbackTransaction()
+            Return False
         End If
 
         ' loop through the steps inthe collection to save those steps
@@ -220,6 +221,7 @@ Public Class rdScriptLoader
             bRet = xQuery.executeAction(xConn, sSQL)
             If bRet = False Then
                 xConn.rollbackTransaction()
+                Return False
             End If
         Next iIndex
         xConn.commitTransaction()
@@ -267,6 +269,11 @@ Public Class rdScriptLoader
         ' over it.
         sSQL = "INSERT INTO tbl_scripts(script_name, step, command, script) VALUES ('" & Replace(sScriptName, "'", "''") & "', 1, 'REM', 'New Script: " & Replace(sScriptName, "'", "''") & "')"
 
+        ' A name already in the list is refused before anything is stored.
+        If m_sScriptList.Contains(sScriptName) Then
+            createNewScript = False
+            Exit Function
+        End If
         ' The name is added to m_sScriptList only after the insert succeeds.
         xQuery = New rdAdoDB.rdQuery
         If (xQuery.executeAction(xConn, sSQL) = False) Then
@@ -322,6 +329,7 @@ Public Class rdScriptLoader
             xRecordset.Close()
         Else
             ' no records means no data, so just exist
+            xRecordset.Close()
             Exit Function
         End If
 
@@ -366,6 +374,7 @@ Public Class rdScriptLoader
             Loop
             xRecordset.Close()
         Else
+            xRecordset.Close()
             Do While scriptList.Count > 0
                 scriptList.Remove(1)
             Loop
@@ -602,16 +611,6 @@ Public Class rdScriptLoader
         Cursor.Current = Cursors.WaitCursor
         ' The upper bound is read once when the loop starts.
         For iStep = 1 To m_sScriptSteps.Count
-            ' Check to see if a step change has been made
-            If m_iNextStep > 0 Then
-                ' A jump takes effect at the top of the next pass: the For loop has already moved
-                ' past the Goto or Prompt step, and this assignment overrides that value, so the
-                ' target step itself runs next. For example, a Goto at step 5 with target 2 runs
-                ' step 2, then 3, and so on. A jump set by the last step is never applied, because
-                ' the loop ends before this check is reached.
-                iStep = m_iNextStep
-                m_iNextStep = 0
-            End If
             xStep = CType(m_sScriptSteps.Item(iStep), rdScriptStep)
             ' check to make sure that we have the definition for this command.
             RaiseEvent messageAvailable("Executing Step " & CStr(iStep))
@@ -747,6 +746,14 @@ Public Class rdScriptLoader
                         Exit Function
                     End If
             End Select
+            ' Check to see if a step change has been made
+            If m_iNextStep > 0 Then
+                ' A jump takes effect at the end of the pass: Next adds one to this value, so the
+                ' target step itself runs next. For example, a Goto at step 5 with target 2 runs
+                ' step 2, then 3, and so on. This holds for a jump set by the last step too.
+                iStep = m_iNextStep - 1
+                m_iNextStep = 0
+            End If
         Next iStep
         ' Reached only when every step returned True.
         Cursor.Current = Cursors.Default
@@ -877,6 +884,11 @@ Public Class rdScriptLoader
             sColValue = sTitleColumn & sColSkeleton
             Try
                 bRet = xQuery.executeAction(xDBConnOut, sColValue)
+                If bRet = False Then
+                    MessageBox.Show(m_xErrorManager.GetString("ERROR_320"), "errorMessages", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    processCOPY_DATA = False
+                    Exit Function
+                End If
                 ' One progress message is raised per row; the numbering starts at 1.
                 RaiseEvent messageAvailable("Record " & CStr(iColIdx + 1) & " was successfully added to the table.")
             Catch xSQLexception As System.Data.SqlClient.SqlException
@@ -1143,7 +1155,7 @@ Public Class rdScriptLoader
         xConn = getDBConnection(dbConn)
         If xConn Is Nothing Then
             ' uh-oh, there is a problem. 
-            MessageBox.Show(m_xErrorManager.GetString("ERROR_310") & sDBName, "errorMessages", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(m_xErrorManager.GetString("ERROR_310") & dbConn, "errorMessages", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processDROP_DATABASE = False
             Exit Function
         End If
@@ -1220,7 +1232,7 @@ Public Class rdScriptLoader
         xConn = getDBConnection(dbConn)
         If xConn Is Nothing Then
             ' uh-oh, there is a problem. 
-            MessageBox.Show(m_xErrorManager.GetString("ERROR_310") & sDBName, "errorMessages", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(m_xErrorManager.GetString("ERROR_310") & dbConn, "errorMessages", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processCREATE_DATABASE = False
             Exit Function
         End If
@@ -1601,6 +1613,7 @@ Public Class rdScriptLoader
             sProgramError = m_xErrorManager.GetString("ERROR_101") & xException.Message
             MessageBox.Show(sProgramError, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             System.Diagnostics.Debug.WriteLine(sProgramError)
+            vQuery.Close()
             If IsNothing(xStream) = False Then xStream.Close()
             If IsNothing(xStreamSchema) = False Then xStreamSchema.Close()
             processStepOUT_XML = False
@@ -1609,6 +1622,7 @@ Public Class rdScriptLoader
             sProgramError = m_xErrorManager.GetString("ERROR_101") & xException.Message
             MessageBox.Show(sProgramError, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             System.Diagnostics.Debug.WriteLine(sProgramError)
+            vQuery.Close()
             If IsNothing(xStream) = False Then xStream.Close()
             If IsNothing(xStreamSchema) = False Then xStreamSchema.Close()
             processStepOUT_XML = False
@@ -1617,6 +1631,7 @@ Public Class rdScriptLoader
             sProgramError = m_xErrorManager.GetString("ERROR_101") & xException.Message
             MessageBox.Show(sProgramError, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             System.Diagnostics.Debug.WriteLine(sProgramError)
+            vQuery.Close()
             If IsNothing(xStream) = False Then xStream.Close()
             If IsNothing(xStreamSchema) = False Then xStreamSchema.Close()
             processStepOUT_XML = False
@@ -1625,6 +1640,7 @@ Public Class rdScriptLoader
             sProgramError = m_xErrorManager.GetString("ERROR_101") & xException.Message
             MessageBox.Show(sProgramError, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             System.Diagnostics.Debug.WriteLine(sProgramError)
+            vQuery.Close()
             If (IsNothing(xStream) = False) Then xStream.Close()
             If (IsNothing(xStreamSchema) = False) Then xStreamSchema.Close()
             processStepOUT_XML = False
@@ -1724,6 +1740,8 @@ Public Class rdScriptLoader
             ' Fields are: message, step to run on Yes, step to run on No. The message cannot
             ' contain a comma, because the first comma ends it.
             MessageBox.Show(m_xErrorManager.GetString("ERROR_115"), "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            processStepPROMPT = False
+            Exit Function
         End If
         ' Step two...
         ' Check the numbers to see that they are really step numbers...
@@ -1753,7 +1771,7 @@ Public Class rdScriptLoader
         ' The prompt and go to values look OK.
         sTemp = sMsg
         ' The default button is No, so pressing Enter takes the No branch. The jump itself is
-        ' applied by processScript on its next pass.
+        ' applied by processScript once this step ends.
         xDialog = MessageBox.Show(sMsg, "Script : ", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
         If xDialog = DialogResult.Yes Then
             ' Go to the yes value 
@@ -1802,7 +1820,7 @@ Public Class rdScriptLoader
             processStepGOTO = False
             Exit Function
         End If
-        ' processScript reads this on its next pass, and the target step runs next.
+        ' processScript reads this once this step ends, and the target step runs next.
         m_iNextStep = iGotoStep
         processStepGOTO = True
 
@@ -2388,10 +2406,12 @@ Public Class rdScriptLoader
         Try
             ' The variable name is the collection key, and keys are compared without regard to
             ' case. Reusing a name that is still connected makes Add raise ArgumentException, so a
-            ' Disconnect step must come before a Connect that reuses a name.
+            ' Disconnect step must come before a Connect that reuses a name; the new connection is
+            ' closed again.
             m_xConnList.Add(vDbObject, dbVariableName, , )
         Catch xArException As System.ArgumentException
             MessageBox.Show(m_xErrorManager.GetString("ERROR_300") & dbVariableName, "errorMessages", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            vDbObject.close()
             processStepDBCONN = False
             Exit Function
         End Try
@@ -2495,6 +2515,7 @@ Public Class rdScriptLoader
             xDatasetOut.WriteXml(xStreamOut)
             xStreamOut.Close()
         Catch xException As Exception
+            xStreamOut.Close()
             sMsg = m_xErrorManager.GetString("ERROR_101") & xException.Message()
             MessageBox.Show(sMsg, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             System.Diagnostics.Debug.WriteLine(sMsg)
