@@ -95,6 +95,11 @@ Public Class MainFormTests
         Registry.LocalMachine.DeleteSubKeyTree(KeyName)
         Assert.Contains("dialog: Unable to open the registry key: SOFTWARE\\Briletix Inc\\rdDataManager", runProgram(""))
         install("")
+        ' A log file that cannot be opened is reported, and the program goes on.
+        Directory.CreateDirectory(Path.Combine(m_sDir, "rdDataManager.log"))
+        Dim sOutput As String = runProgram("exit")
+        Assert.Contains("dialog: Unable to open the log file.", sOutput)
+        Assert.Contains("main window: Enterprise Data Manager 1.0", sOutput)
         File.Delete(Path.Combine(m_sDir, "rdDataManager.mdb"))
         Assert.Contains("dialog: Unable to open the management database: ", runProgram(""))
     End Sub
@@ -149,11 +154,14 @@ Public Class MainFormTests
         Dim sSaved As List(Of String) = Rows(m_sDB, "SELECT * FROM tbl_scripts")
         Dim sFile As String = Path.Combine(m_sDir, "alpha.xml")
         Using xMain As rdDataManager.frmMain = start()
-            ' The file dialogs are cancelled: the name set before stays chosen.
-            Using xAnswers As New DialogAnswerer(DialogResult.OK, DialogResult.Yes, DialogResult.Cancel, DialogResult.OK)
+            ' The file dialogs keep the name set before; a cancelled save exports nothing.
+            Dim xSave As New Action(Of Form)(Sub(xForm As Form) xForm.Controls.OfType(Of Button)().First(Function(xButton) xButton.Text.Contains("Save")).PerformClick())
+            Using xAnswers As New DialogAnswerer(DialogResult.OK, DialogResult.Yes, DialogResult.Cancel, DialogResult.Yes, xSave, DialogResult.OK)
                 xMain.MenuItem13.PerformClick()
                 xMain.cbScripts.SelectedIndex = 0
                 xMain.odFile.FileName = sFile
+                xMain.MenuItem13.PerformClick()
+                Assert.False(File.Exists(sFile))
                 xMain.MenuItem13.PerformClick()
                 Assert.Equal("There is no script loaded to export.", xAnswers.Shown(0))
                 Assert.Equal("The script was exported.", xAnswers.Shown.Last())

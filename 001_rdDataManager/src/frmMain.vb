@@ -377,7 +377,6 @@ Public Class frmMain
 
             MessageBox.Show(sFullKey, "rdDataManager", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
 
-            m_messageLog = Nothing
         End If
 
         m_messageLog.setLogLevel(rdMessageLog.rdLogLevel.rdLogLevelDebug)
@@ -554,12 +553,11 @@ Public Class frmMain
         If cbScripts.Items.Count >= 1 Then
             sScriptName = cbScripts.Items.Item(0)
             Call rdScriptEdit.loadScript(sScriptName)
+            cbScripts.Text = sScriptName
         Else
             cbScripts.Text = ""
             rdScriptEdit.clearStep()
         End If
-
-        cbScripts.Text = sScriptName
 
     End Sub
 
@@ -629,7 +627,9 @@ Public Class frmMain
         End If
 
         odFile.Filter = "XML Data File (*.xml) | *.xml"
-        odFile.ShowDialog()
+        If odFile.ShowDialog() = DialogResult.Cancel Then
+            Exit Sub
+        End If
         sFile = odFile.FileName
 
         If rdScriptEdit.exportScript(sFile) Then
