@@ -38,6 +38,7 @@ Public Class CoreTests
         Assert.Equal("2.5", xQuery.prepData(2.5))
         Assert.Equal("'it''s'", xQuery.prepData("it's"))
         Assert.Equal("0x00FF10", xQuery.prepData(New Byte() {0, 255, 16}))
+        Assert.Equal("NULL", xQuery.prepData(DBNull.Value))
         Dim xCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
         Try

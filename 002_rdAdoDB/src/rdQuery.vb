@@ -190,6 +190,10 @@ Public Class rdQuery
         If xData Is Nothing Then
             Return ""
         End If
+        ' A database null, as Copy Table Data reads it, is written as the SQL keyword.
+        If IsDBNull(xData) Then
+            Return "NULL"
+        End If
 
         Dim xType As System.Type
         xType = xData.GetType
