@@ -26,6 +26,10 @@ Public Class rdDataScript
 		'This call is required by the Windows Form Designer.
 		InitializeComponent()
 		
+		' The connection and loader must exist before any other member that uses them is
+		' called, which a host may do before Load.
+		createDBConn()
+		m_xScriptLoader = New rdScriptLoader
 	End Sub 'New
 	
 	Public Property managementDatabaseType() As rdAdoDB.rdDatabaseType
@@ -240,9 +244,7 @@ Public Class rdDataScript
 	End Function
 	
 	Public Function loadScriptList() As Boolean
-		' The host may set the connect string before Load has made the loader.
-		If m_xScriptLoader Is Nothing Then m_xScriptLoader = New rdScriptLoader
-		If m_xDBConn Is Nothing OrElse m_xDBConn.isOpen = False Then
+		If m_xDBConn.isOpen = False Then
 			createDBConn()
 			m_xDBConn.open(m_sManagementConnectString, m_eManagementDatabaseType)
 		End If
@@ -341,13 +343,6 @@ Public Class rdDataScript
 	Private Sub rdDataScript_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		Dim iCt1 As Integer
 		Dim bResult As Boolean
-		
-		' The connection and loader must exist before any other member that uses them is
-		' called; loadScriptList may have made them already.
-		If m_xScriptLoader Is Nothing Then
-			createDBConn()
-			m_xScriptLoader = New rdScriptLoader
-		End If
 		
 		m_sCurrentScriptName = ""
 		If m_sCurrentScriptName.Length > 0 Then
