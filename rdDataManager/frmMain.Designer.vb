@@ -19,40 +19,40 @@ Partial Class frmMain
     'Do not modify it using the code editor.
     Friend WithEvents hpHelp As System.Windows.Forms.HelpProvider
     Friend WithEvents mmMainMenu As System.Windows.Forms.MainMenu
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
+    Friend WithEvents miFile As System.Windows.Forms.MenuItem
+    Friend WithEvents miExit As System.Windows.Forms.MenuItem
+    Friend WithEvents miNewScript As System.Windows.Forms.MenuItem
     Friend WithEvents rdScriptEdit As rdDataScript.rdDataScript
     Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem5 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem8 As System.Windows.Forms.MenuItem
+    Friend WithEvents miDeleteScript As System.Windows.Forms.MenuItem
+    Friend WithEvents miHelp As System.Windows.Forms.MenuItem
     Friend WithEvents gbAvailableScripts As System.Windows.Forms.GroupBox
     Friend WithEvents MenuItem9 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem10 As System.Windows.Forms.MenuItem
+    Friend WithEvents miAbout As System.Windows.Forms.MenuItem
     Friend WithEvents ofFile As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents MenuItem11 As System.Windows.Forms.MenuItem
+    Friend WithEvents miRegister As System.Windows.Forms.MenuItem
     Friend WithEvents cbScripts As System.Windows.Forms.ComboBox
     Friend WithEvents MenuItem14 As System.Windows.Forms.MenuItem
     Friend WithEvents odFile As System.Windows.Forms.SaveFileDialog
-    Friend WithEvents MenuItem12 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem13 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem15 As System.Windows.Forms.MenuItem
+    Friend WithEvents miImportScript As System.Windows.Forms.MenuItem
+    Friend WithEvents miExportScript As System.Windows.Forms.MenuItem
+    Friend WithEvents miSupportWebsite As System.Windows.Forms.MenuItem
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(frmMain))
         Me.mmMainMenu = New System.Windows.Forms.MainMenu
-        Me.MenuItem1 = New System.Windows.Forms.MenuItem
-        Me.MenuItem3 = New System.Windows.Forms.MenuItem
-        Me.MenuItem5 = New System.Windows.Forms.MenuItem
-        Me.MenuItem12 = New System.Windows.Forms.MenuItem
-        Me.MenuItem13 = New System.Windows.Forms.MenuItem
+        Me.miFile = New System.Windows.Forms.MenuItem
+        Me.miNewScript = New System.Windows.Forms.MenuItem
+        Me.miDeleteScript = New System.Windows.Forms.MenuItem
+        Me.miImportScript = New System.Windows.Forms.MenuItem
+        Me.miExportScript = New System.Windows.Forms.MenuItem
         Me.MenuItem4 = New System.Windows.Forms.MenuItem
-        Me.MenuItem2 = New System.Windows.Forms.MenuItem
-        Me.MenuItem8 = New System.Windows.Forms.MenuItem
-        Me.MenuItem15 = New System.Windows.Forms.MenuItem
+        Me.miExit = New System.Windows.Forms.MenuItem
+        Me.miHelp = New System.Windows.Forms.MenuItem
+        Me.miSupportWebsite = New System.Windows.Forms.MenuItem
         Me.MenuItem9 = New System.Windows.Forms.MenuItem
-        Me.MenuItem11 = New System.Windows.Forms.MenuItem
+        Me.miRegister = New System.Windows.Forms.MenuItem
         Me.MenuItem14 = New System.Windows.Forms.MenuItem
-        Me.MenuItem10 = New System.Windows.Forms.MenuItem
+        Me.miAbout = New System.Windows.Forms.MenuItem
         Me.gbAvailableScripts = New System.Windows.Forms.GroupBox
         Me.cbScripts = New System.Windows.Forms.ComboBox
         Me.odFile = New System.Windows.Forms.SaveFileDialog
@@ -64,76 +64,76 @@ Partial Class frmMain
         '
         'mmMainMenu
         '
-        Me.mmMainMenu.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem1, Me.MenuItem8})
+        Me.mmMainMenu.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.miFile, Me.miHelp})
         '
-        'MenuItem1
+        'miFile
         '
-        Me.MenuItem1.Index = 0
-        Me.MenuItem1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem3, Me.MenuItem5, Me.MenuItem12, Me.MenuItem13, Me.MenuItem4, Me.MenuItem2})
-        Me.MenuItem1.Text = "&File"
+        Me.miFile.Index = 0
+        Me.miFile.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.miNewScript, Me.miDeleteScript, Me.miImportScript, Me.miExportScript, Me.MenuItem4, Me.miExit})
+        Me.miFile.Text = "&File"
         '
-        'MenuItem3
+        'miNewScript
         '
-        Me.MenuItem3.Index = 0
-        Me.MenuItem3.Shortcut = System.Windows.Forms.Shortcut.F2
-        Me.MenuItem3.Text = "&New Script"
+        Me.miNewScript.Index = 0
+        Me.miNewScript.Shortcut = System.Windows.Forms.Shortcut.F2
+        Me.miNewScript.Text = "&New Script"
         '
-        'MenuItem5
+        'miDeleteScript
         '
-        Me.MenuItem5.Index = 1
-        Me.MenuItem5.Text = "&Delete Script"
+        Me.miDeleteScript.Index = 1
+        Me.miDeleteScript.Text = "&Delete Script"
         '
-        'MenuItem12
+        'miImportScript
         '
-        Me.MenuItem12.Index = 2
-        Me.MenuItem12.Text = "&Import Script"
+        Me.miImportScript.Index = 2
+        Me.miImportScript.Text = "&Import Script"
         '
-        'MenuItem13
+        'miExportScript
         '
-        Me.MenuItem13.Index = 3
-        Me.MenuItem13.Text = "&Export Script"
+        Me.miExportScript.Index = 3
+        Me.miExportScript.Text = "&Export Script"
         '
         'MenuItem4
         '
         Me.MenuItem4.Index = 4
         Me.MenuItem4.Text = "-"
         '
-        'MenuItem2
+        'miExit
         '
-        Me.MenuItem2.Index = 5
-        Me.MenuItem2.Text = "E&xit"
+        Me.miExit.Index = 5
+        Me.miExit.Text = "E&xit"
         '
-        'MenuItem8
+        'miHelp
         '
-        Me.MenuItem8.Index = 1
-        Me.MenuItem8.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem15, Me.MenuItem9, Me.MenuItem11, Me.MenuItem14, Me.MenuItem10})
-        Me.MenuItem8.Text = "&Help"
+        Me.miHelp.Index = 1
+        Me.miHelp.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.miSupportWebsite, Me.MenuItem9, Me.miRegister, Me.MenuItem14, Me.miAbout})
+        Me.miHelp.Text = "&Help"
         '
-        'MenuItem15
+        'miSupportWebsite
         '
-        Me.MenuItem15.Index = 0
-        Me.MenuItem15.Shortcut = System.Windows.Forms.Shortcut.F1
-        Me.MenuItem15.Text = "Technical Support Website"
+        Me.miSupportWebsite.Index = 0
+        Me.miSupportWebsite.Shortcut = System.Windows.Forms.Shortcut.F1
+        Me.miSupportWebsite.Text = "Technical Support Website"
         '
         'MenuItem9
         '
         Me.MenuItem9.Index = 1
         Me.MenuItem9.Text = "-"
         '
-        'MenuItem11
+        'miRegister
         '
-        Me.MenuItem11.Index = 2
-        Me.MenuItem11.Text = "Register Data Manger"
+        Me.miRegister.Index = 2
+        Me.miRegister.Text = "Register Data Manger"
         '
         'MenuItem14
         '
         Me.MenuItem14.Index = 3
         Me.MenuItem14.Text = "-"
         '
-        'MenuItem10
+        'miAbout
         '
-        Me.MenuItem10.Index = 4
-        Me.MenuItem10.Text = "&About Briletix, Inc."
+        Me.miAbout.Index = 4
+        Me.miAbout.Text = "&About Briletix, Inc."
         '
         'gbAvailableScripts
         '

@@ -6,7 +6,7 @@ Imports Microsoft.Win32
 Public Class frmMain
 
     ''' <summary>
-    ''' The connection and log objects are only created here. The connection opens in Form1_Load and
+    ''' The connection and log objects are only created here. The connection opens in frmMain_Load and
     ''' the log file is opened there too.
     ''' </summary>
     Public Sub New()
@@ -29,7 +29,7 @@ Public Class frmMain
     Private m_xLogoManager As System.Resources.ResourceManager
     Private m_sCurrentDirectory As String
     ''' <summary>
-    ''' These fields are filled by readRegistryKeys during Form1_Load.
+    ''' These fields are filled by readRegistryKeys during frmMain_Load.
     ''' </summary>
     Public sVersion As String
     Public sInstallKey As String
@@ -279,7 +279,7 @@ Public Class frmMain
     ''' m_xMessageManager. The registry is read before the evaluation check that uses its values.
     ''' The database opens before the script list is read. The modal splash comes last.
     ''' </summary>
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim bRetValue As Boolean
         Dim dNow As DateTime
         Dim dInstallDate As DateTime
@@ -319,7 +319,7 @@ Public Class frmMain
         If String.Compare(Trim("" & sCurrentKey), Trim("" & sRegistrationKey)) = 0 And Trim(sCurrentKey) <> "" Then
 
             fSplash.lblEval.Text &= sRegistrationKey
-            MenuItem11.Enabled = False
+            miRegister.Enabled = False
         Else
             Try
                 ' A blank or whitespace-only install key is treated as a first run.
@@ -439,7 +439,7 @@ Public Class frmMain
 
         fSplash.ShowDialog()
 
-    End Sub ' Form1_Load
+    End Sub ' frmMain_Load
 
     Private Sub cbScripts_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbScripts.SelectedIndexChanged
         Dim sScriptSelected As String
@@ -460,19 +460,19 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub MenuItem2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
+    Private Sub miExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miExit.Click
         Application.Exit()
     End Sub
 
     ''' <summary>
     ''' Closing the main window ends the whole application.
     ''' </summary>
-    Private Sub frmMain_Closed(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        RemoveHandler MyBase.Closing, AddressOf frmMain_Closed
+    Private Sub frmMain_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+        RemoveHandler MyBase.Closing, AddressOf frmMain_Closing
         Application.Exit()
     End Sub
 
-    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
+    Private Sub miNewScript_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miNewScript.Click
         Dim sMsg As String
         Dim sScript As String
         Dim bRetVal As Boolean
@@ -522,7 +522,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
+    Private Sub miDeleteScript_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miDeleteScript.Click
         Dim sScriptName As String
         Dim sMsg As String
         Dim nScriptIndex As Integer
@@ -561,7 +561,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub MenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem12.Click
+    Private Sub miImportScript_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miImportScript.Click
         Dim sFile As String
         Dim nResult As System.Windows.Forms.DialogResult
         Dim sMsg As String
@@ -603,7 +603,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub MenuItem13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem13.Click
+    Private Sub miExportScript_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miExportScript.Click
         Dim nResult As System.Windows.Forms.DialogResult
         Dim sMsg As String
         Dim sFile As String
@@ -646,7 +646,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub MenuItem10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem10.Click
+    Private Sub miAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miAbout.Click
         Dim fAbout As New frmAbout
 
         fAbout.Icon = Icon
@@ -682,7 +682,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub MenuItem11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem11.Click
+    Private Sub miRegister_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miRegister.Click
         Dim fRegister As New frmRegister
 
         fRegister.Icon = Icon
@@ -692,7 +692,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub MenuItem15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem15.Click
+    Private Sub miSupportWebsite_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miSupportWebsite.Click
         System.Diagnostics.Process.Start("xdg-open", "http://www.briletix.com/support/services/")
     End Sub
 End Class

@@ -28,7 +28,7 @@ Friend Module ChildProgram
     Private Sub endFromMainWindow(ByVal sender As Object, ByVal e As EventArgs)
         Dim xMain As rdDataManager.frmMain = CType(sender, rdDataManager.frmMain)
         Console.WriteLine("main window: " & xMain.Text)
-        If m_sAction = "exit" Then xMain.MenuItem2.PerformClick()
+        If m_sAction = "exit" Then xMain.miExit.PerformClick()
         If m_sAction = "close" Then xMain.Close()
     End Sub
 

@@ -119,9 +119,9 @@ Public Class MainFormTests
         install("")
         Using xMain As rdDataManager.frmMain = start()
             Using xAnswers As New DialogAnswerer(prompt("delta"), prompt("  "), DialogResult.OK, DialogResult.Cancel)
-                xMain.MenuItem3.PerformClick()
-                xMain.MenuItem3.PerformClick()
-                xMain.MenuItem3.PerformClick()
+                xMain.miNewScript.PerformClick()
+                xMain.miNewScript.PerformClick()
+                xMain.miNewScript.PerformClick()
                 Assert.Equal("The script name cannot be blank.", xAnswers.Shown(2))
                 Assert.Equal(4, xAnswers.Shown.Count)
             End Using
@@ -139,7 +139,7 @@ Public Class MainFormTests
         Using xMain As rdDataManager.frmMain = start()
             xMain.cbScripts.SelectedIndex = 0
             Using xAnswers As New DialogAnswerer(DialogResult.Yes)
-                xMain.MenuItem5.PerformClick()
+                xMain.miDeleteScript.PerformClick()
             End Using
             Assert.Equal({"beta"}, xMain.cbScripts.Items.Cast(Of String)())
             Assert.Equal("beta", xMain.rdScriptEdit.currentScript)
@@ -157,21 +157,21 @@ Public Class MainFormTests
             ' The file dialogs keep the name set before; a cancelled save exports nothing.
             Dim xSave As New Action(Of Form)(Sub(xForm As Form) xForm.Controls.OfType(Of Button)().First(Function(xButton) xButton.Text.Contains("Save")).PerformClick())
             Using xAnswers As New DialogAnswerer(DialogResult.OK, DialogResult.Yes, DialogResult.Cancel, DialogResult.Yes, xSave, DialogResult.OK)
-                xMain.MenuItem13.PerformClick()
+                xMain.miExportScript.PerformClick()
                 xMain.cbScripts.SelectedIndex = 0
                 xMain.odFile.FileName = sFile
-                xMain.MenuItem13.PerformClick()
+                xMain.miExportScript.PerformClick()
                 Assert.False(File.Exists(sFile))
-                xMain.MenuItem13.PerformClick()
+                xMain.miExportScript.PerformClick()
                 Assert.Equal("There is no script loaded to export.", xAnswers.Shown(0))
                 Assert.Equal("The script was exported.", xAnswers.Shown.Last())
             End Using
             Exec(m_sDB, "DELETE FROM tbl_scripts")
             Using xAnswers As New DialogAnswerer(DialogResult.Cancel, DialogResult.OK, DialogResult.Cancel, DialogResult.Yes, DialogResult.OK)
                 xMain.ofFile.FileName = ""
-                xMain.MenuItem12.PerformClick()
+                xMain.miImportScript.PerformClick()
                 xMain.ofFile.FileName = sFile
-                xMain.MenuItem12.PerformClick()
+                xMain.miImportScript.PerformClick()
                 Assert.Equal("No file was selected to import.", xAnswers.Shown(1))
                 Assert.Equal("The script was imported.", xAnswers.Shown.Last())
             End Using
@@ -192,7 +192,7 @@ Public Class MainFormTests
                         xRegister.tbKey.Text = "ABC-123"
                         xRegister.btnOK.PerformClick()
                     End Sub))
-                xMain.MenuItem11.PerformClick()
+                xMain.miRegister.PerformClick()
             End Using
         End Using
         Assert.Equal({"Ann", "Acme", "ABC-123"}, {registryValue("RegistrationName"), registryValue("RegistrationCompany"), registryValue("RegistrationKey")})
@@ -201,7 +201,7 @@ Public Class MainFormTests
             Assert.Equal("Ann" & vbCrLf & "Acme", m_sLabels(2))
             Assert.Equal("Evaluatoin period: 30 days are left.", m_sLabels(3))
             Using xAnswers As New DialogAnswerer(New Action(Of Form)(AddressOf readLabels))
-                xMain.MenuItem10.PerformClick()
+                xMain.miAbout.PerformClick()
             End Using
             Assert.Equal({"Enterprise Data Manager", "Version 1.0", "Ann" & vbCrLf & "Acme", "Registration Key: ABC-123"}, m_sLabels)
         End Using
@@ -231,7 +231,7 @@ Public Class MainFormTests
         Environment.SetEnvironmentVariable("PATH", m_sDir & ":" & sPath)
         Try
             Using xMain As rdDataManager.frmMain = start()
-                xMain.MenuItem15.PerformClick()
+                xMain.miSupportWebsite.PerformClick()
                 For i As Integer = 1 To 100
                     If File.Exists(sRecord) AndAlso File.ReadAllText(sRecord) <> "" Then Exit For
                     Threading.Thread.Sleep(100)
