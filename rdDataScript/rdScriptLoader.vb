@@ -178,8 +178,6 @@ Public Class rdScriptLoader
         ' per step, all inside one transaction on xConn.
         Dim iIndex As Integer
         Dim sSQL As String
-        Dim xRecordSet As System.Data.SqlClient.SqlDataReader
-        Dim xTrans As System.Data.SqlClient.SqlTransaction
         Dim xQuery As rdAdoDB.rdQuery
         Dim bRet As Boolean
 
@@ -232,12 +230,8 @@ Public Class rdScriptLoader
     ' Delete a script from the database
     Public Function deleteScript(ByVal xconn As rdAdoDB.rdDBConn, ByVal sScriptName As String) As Boolean
         Dim sSQL As String
-        Dim xRecordSet As Object
-        Dim xTrans As System.Data.SqlClient.SqlTransaction
         Dim xQuery As rdAdoDB.rdQuery
         Dim bRet As Boolean
-        Dim rxcode As rdAdoDB.rdQuerySchema
-        Dim xscriptStep As rdScriptStep
 
         ' Removes every row stored under the name. A name with no rows still succeeds.
         sSQL = "DELETE FROM tbl_scripts WHERE script_name = '" & Replace(sScriptName, "'", "''") & "'"
@@ -258,10 +252,7 @@ Public Class rdScriptLoader
     Public Function createNewScript(ByVal xConn As rdAdoDB.rdDBConn, ByVal sScriptName As String) As Boolean
 
         Dim sSQL As String
-        Dim xRecordset As Object
         Dim xQuery As rdAdoDB.rdQuery
-        Dim rxcode As rdAdoDB.rdQuerySchema
-        Dim xscriptStep As rdScriptStep
 
 
         ' The new script is one row, step 1, with command 'REM' and the text "New Script: "
@@ -348,8 +339,6 @@ Public Class rdScriptLoader
         Dim rxcode As rdAdoDB.rdQuerySchema
         Dim bRet As Boolean
         Dim iColCount As Integer 'Column Counter
-        Dim iIndex As Integer
-        Dim iNumScripts As Integer
 
         ' DISTINCT keeps names unique, which the collection keys require.
         sSQL = "SELECT DISTINCT script_name FROM tbl_scripts ORDER BY script_name"
@@ -493,8 +482,6 @@ Public Class rdScriptLoader
         Dim iLoc As Integer
         Dim xStep As rdScriptStep
         Dim sLine As String
-        Dim sDBName As String
-        Dim sTableName As String
 
         'Check to make sure the step number is within a valid range
         If iStepNum < 1 Or iStepNum > m_sScriptSteps.Count Then
@@ -535,8 +522,6 @@ Public Class rdScriptLoader
         Dim iLoc2 As Integer
         Dim xStep As rdScriptStep
         Dim sLine As String
-        Dim sDBName As String
-        Dim sTableName As String
 
         'Check to make sure the step number is within a valid range
         If iStepNum < 1 Or iStepNum > m_sScriptSteps.Count Then
@@ -592,7 +577,6 @@ Public Class rdScriptLoader
         Dim iStep As Integer
         Dim xStep As rdScriptStep
         Dim bRet As Boolean
-        Dim sLine As String
 
         RaiseEvent messageAvailable("Starting Script")
 
@@ -771,7 +755,6 @@ Public Class rdScriptLoader
         Dim dbConnIn As String 'the source database name
         Dim dbConnOut As String 'the destination database name
         Dim sTableNameSrc As String 'The source table name
-        Dim sTableNameDst As String 'The destination table name
         Dim bRet As Boolean
         Dim xDBConnIn As rdAdoDB.rdDBConn
         Dim xDBConnOut As rdAdoDB.rdDBConn
@@ -784,9 +767,7 @@ Public Class rdScriptLoader
         Dim sTitleColumn As String
         Dim sColSkeleton As String
         Dim sColValue As String
-        Dim xRowdatar As DataRow
         Dim iColIdx As Long
-        Dim iNumRows As Long
         Dim vNum As Object
         Dim xQuery As rdAdoDB.rdQuery
         Dim xScriptStep As rdScriptStep
@@ -957,7 +938,6 @@ Public Class rdScriptLoader
 
         ' the variables are set and the connection exists, try dropping the table
         Dim xQuery As rdAdoDB.rdQuery
-        Dim xDialog As DialogResult
 
         Try
             xQuery = New rdAdoDB.rdQuery
@@ -1057,7 +1037,6 @@ Public Class rdScriptLoader
             Exit Function
         End If
         ' the variables are set and the connection exists, see if we already have a table
-        Dim xDialog As DialogResult
         Dim xQuery As rdAdoDB.rdQuery
 
         Try
@@ -1160,7 +1139,6 @@ Public Class rdScriptLoader
             Exit Function
         End If
         ' the variables are set and the connection exists, try dropping the database
-        Dim xDialog As DialogResult
         Dim xQuery As rdAdoDB.rdQuery
 
         Try
@@ -1237,7 +1215,6 @@ Public Class rdScriptLoader
             Exit Function
         End If
         ' the variables are set and the connection exists, try creating the database
-        Dim xDialog As DialogResult
         Dim xQuery As rdAdoDB.rdQuery
 
         Try
@@ -1279,11 +1256,8 @@ Public Class rdScriptLoader
         Dim sData As String
         Dim sValues As String
         Dim xWorkDS As DataSet
-        Dim xWorkTb As DataTable
         Dim bRet As Boolean
         Dim xDBConn As rdAdoDB.rdDBConn
-        Dim xQuery As rdAdoDB.rdQuery
-        Dim iNumCols As Long
         Dim iNumRows As Long
         Dim lCount As Integer
         Dim lPos As Long
@@ -1671,13 +1645,8 @@ Public Class rdScriptLoader
     ' Message command
     Private Function processStepMESSAGE(ByVal iStepNum As Integer) As Boolean
 
-        Dim bRet As Boolean
         Dim xScriptStep As rdScriptStep
         Dim sMessage As String
-        Dim iCount As Integer
-        Dim xDialog As DialogResult
-        Dim xDBConn As rdAdoDB.rdDBConn   ' Make a db resource for the prompt
-        Dim xDBQuery As rdAdoDB.rdQuery    ' Make a dbViewer for the prompt
 
         'Check to make sure the step number is within a valid range
         If iStepNum < 1 Or iStepNum > m_sScriptSteps.Count Then
@@ -1710,7 +1679,6 @@ Public Class rdScriptLoader
     ' Prompt command
     Private Function processStepPROMPT(ByVal iStepNum As Integer) As Boolean
 
-        Dim bRet As Boolean
         Dim iStepYes As Integer
         Dim iStepNo As Integer
         Dim sMsg As String
@@ -1718,10 +1686,7 @@ Public Class rdScriptLoader
         Dim sTemp As String
         Dim sStepYes As String
         Dim sStepNo As String
-        Dim iCount As Integer
         Dim xDialog As DialogResult
-        Dim xDBConn As rdAdoDB.rdDBConn   ' Make a db resource for the prompt
-        Dim xDBQuery As rdAdoDB.rdQuery    ' Make a dbViewer for the prompt
 
         'Check to make sure the step number is within a valid range
         If iStepNum < 1 Or iStepNum > m_sScriptSteps.Count Then
@@ -1787,7 +1752,6 @@ Public Class rdScriptLoader
     ' Goto command
     Private Function processStepGOTO(ByVal iStepNum As Integer) As Boolean
 
-        Dim bRet As Boolean
         Dim iGotoStep As Integer
         Dim xScriptStep As rdScriptStep
         Dim sGotoLoc As String
@@ -1832,14 +1796,11 @@ Public Class rdScriptLoader
 
 
         Dim bRet As Boolean
-        Dim bSup As Boolean
-        Dim sDBName As String
         Dim xStep As rdScriptStep
         Dim sTranName As String
         Dim sError As String
         Dim result As DialogResult
         Dim xDBConn As rdAdoDB.rdDBConn
-        Dim xDB As rdAdoDB.rdQuery
 
         'Check to make sure the step number is within a valid range
         If iStepNum < 1 Or iStepNum > m_sScriptSteps.Count Then
@@ -1942,14 +1903,11 @@ Public Class rdScriptLoader
     Private Function processStepCOMMIT_TRANS(ByVal iStepNum As Integer) As Boolean
 
         Dim bRet As Boolean
-        Dim sDBName As String
         Dim xStep As rdScriptStep
         Dim sTranName As String
-        Dim xErrorCode As Object
         Dim sError As String
         Dim result As DialogResult
         Dim xDBConn As rdAdoDB.rdDBConn
-        Dim xDB As rdAdoDB.rdQuery
 
         'Check to make sure the step number is within a valid range
         If iStepNum < 1 Or iStepNum > m_sScriptSteps.Count Then
@@ -2047,14 +2005,11 @@ Public Class rdScriptLoader
     Private Function processStepBEGIN_TRANS(ByVal iStepNum As Integer) As Boolean
 
         Dim bRet As Boolean
-        Dim sDBName As String
         Dim xStep As rdScriptStep
         Dim sTranName As String
         Dim sError As String
         Dim result As DialogResult
-        Dim xErrorCode As Object
         Dim xDBConn As rdAdoDB.rdDBConn
-        Dim xDB As rdAdoDB.rdQuery
 
         'Check to make sure the step number is within a valid range
         If iStepNum < 1 Or iStepNum > m_sScriptSteps.Count Then
@@ -2215,13 +2170,9 @@ Public Class rdScriptLoader
     ' DBDISCONNECT command.
     Private Function processStepDBDISCONNECT(ByVal iStepNum As Integer) As Boolean
 
-        Dim dbconn As String
         Dim xStep As rdScriptStep
         Dim xDBConn As rdAdoDB.rdDBConn
-        Dim xDB As rdAdoDB.rdQuery
         Dim sDBName As String
-        Dim bRet As Boolean
-        Dim vDbObject As Object
 
         'Check to make sure the step number is within a valid range
         If iStepNum < 1 Or iStepNum > m_sScriptSteps.Count Then
@@ -2273,7 +2224,6 @@ Public Class rdScriptLoader
         Dim dbName As String
         Dim bRet As Boolean
         Dim bFound As Boolean
-        Dim iLoc As Integer
         Dim vDbObject As Object
 
         'Check to make sure the step number is within a valid range
@@ -2332,7 +2282,6 @@ Public Class rdScriptLoader
             Dim sStr2 As String 'a string to save off the file name
             Dim sStr3 As String ' a string used to prompt the user.
             Dim xIprompt As DialogResult
-            Dim knd As Boolean
             ' The OleDbConnection is used only to parse the connection string and read its Data
             ' Source value as the database file path. It is never opened.
             x1.ConnectionString = dbconn
@@ -2424,16 +2373,13 @@ Public Class rdScriptLoader
 
         ' Writes the loaded steps as XML data only, with no schema, as one tbl_scripts table. The
         ' root element is named after the script.
-        Dim bRet As Boolean
         Dim iStep As Integer
         Dim sMsg As String
-        Dim xRow As Object
         Dim xScriptStep As rdScriptStep
         Dim xStreamOut As System.IO.StreamWriter
         Dim xDatasetOut As System.Data.DataSet
         Dim xDatatableOut As System.Data.DataTable
         Dim xRowOut As System.Data.DataRow
-        Dim xException2 As Exception
 
         Try
             Cursor.Current = Cursors.WaitCursor
@@ -2533,18 +2479,12 @@ Public Class rdScriptLoader
 
         ' Replaces the loaded script with the steps read from an XML file written by exportScript.
         ' The script name comes from the DataSet name.
-        Dim bRet As Boolean
         Dim iCount As Integer
-        Dim iIndex As Integer
         Dim sMsg As String
-        Dim xRow As Object
         Dim xScriptStep As rdScriptStep
         Dim xStreamIn As System.IO.StreamReader
         Dim xDataSetIn As System.Data.DataSet
         Dim xDataTableIn As System.Data.DataTable
-        Dim xDataColumnsIn() As System.Data.DataColumn
-        Dim xDataColumnQuery As System.Data.DataColumnCollection
-        Dim lRows As Long
         Dim iRowCount As Integer
         Try
             Cursor.Current = Cursors.WaitCursor
