@@ -23,7 +23,7 @@ Public Class rdScriptLoader
     ''' <summary>
     ''' The keys are the script names themselves, so each name can appear only once.
     ''' </summary>
-    Private m_sScriptList As New Collection 'A list of el nombres of the scripts
+    Private m_sScriptList As New Collection 'A list of the names of the scripts
     ''' <summary>
     ''' A 1-based Collection of rdScriptStep. The position, not the stored step number, is what
     ''' processScript, Goto and Prompt use.
@@ -287,7 +287,7 @@ Public Class rdScriptLoader
         Dim sSQL As String
         Dim xRecordset As Object
         Dim xQuery As rdAdoDB.rdQuery
-        Dim rxcode As rdAdoDB.rdQuerySchema
+        Dim xSchema As rdAdoDB.rdQuerySchema
         Dim xscriptStep As rdScriptStep ' An instance of the = scriptStep class
         Dim bRet As Boolean
 
@@ -300,7 +300,7 @@ Public Class rdScriptLoader
         sSQL = "SELECT * FROM tbl_scripts WHERE script_name = '" & Replace(sScriptName, "'", "''") & "' ORDER BY step"
 
         xQuery = New rdAdoDB.rdQuery
-        xQuery.execute(xConn, sSQL, xRecordset, rxcode)
+        xQuery.execute(xConn, sSQL, xRecordset, xSchema)
 
         bRet = CBool(xRecordset.Read)
         If bRet = True Then
@@ -311,9 +311,9 @@ Public Class rdScriptLoader
                 ' Columns are read by position 1 to 3 of SELECT *. This relies on tbl_scripts
                 ' keeping the column order script_name, step, command, script used by the INSERT
                 ' statements.
-                xscriptStep.m_iStepNum = xRecordset(rxcode.getColumnName(1))
-                xscriptStep.m_sCommand = xRecordset(rxcode.getColumnName(2))
-                xscriptStep.m_sScript = xRecordset(rxcode.getColumnName(3))
+                xscriptStep.m_iStepNum = xRecordset(xSchema.getColumnName(1))
+                xscriptStep.m_sCommand = xRecordset(xSchema.getColumnName(2))
+                xscriptStep.m_sScript = xRecordset(xSchema.getColumnName(3))
                 scriptSteps.Add(xscriptStep)
                 bRet = xRecordset.Read
             Loop
@@ -336,7 +336,7 @@ Public Class rdScriptLoader
         Dim sSQL As String
         Dim xRecordset As Object
         Dim xQuery As rdAdoDB.rdQuery
-        Dim rxcode As rdAdoDB.rdQuerySchema
+        Dim xSchema As rdAdoDB.rdQuerySchema
         Dim bRet As Boolean
         Dim iColCount As Integer 'Column Counter
 
@@ -344,9 +344,9 @@ Public Class rdScriptLoader
         sSQL = "SELECT DISTINCT script_name FROM tbl_scripts ORDER BY script_name"
 
         xQuery = New rdAdoDB.rdQuery
-        xQuery.execute(xConn, sSQL, xRecordset, rxcode)
+        xQuery.execute(xConn, sSQL, xRecordset, xSchema)
 
-        iColCount = rxcode.getNumCols
+        iColCount = xSchema.getNumCols
 
         bRet = CBool(xRecordset.read)
         If bRet = True Then
@@ -767,11 +767,11 @@ Public Class rdScriptLoader
         Dim sTitleColumn As String
         Dim sColSkeleton As String
         Dim sColValue As String
-        Dim iColIdx As Long
-        Dim vNum As Object
+        Dim iRowIdx As Long
+        Dim vValue As Object
         Dim xQuery As rdAdoDB.rdQuery
         Dim xScriptStep As rdScriptStep
-        Dim xAdapter As DataTable
+        Dim xDataTable As DataTable
 
         If iStepNum < 1 Or iStepNum > m_sScriptSteps.Count Then
             MessageBox.Show(m_xErrorManager.GetString("ERROR_100"), "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -843,19 +843,19 @@ Public Class rdScriptLoader
         sColSkeleton = sColSkeleton & " ) "
 
         ' Loop through the rows and add the data to the new database
-        xAdapter = xDataSet.Tables(sTableNameSrc)
+        xDataTable = xDataSet.Tables(sTableNameSrc)
         xQuery = New rdAdoDB.rdQuery
         ' Added to write data to the table. 
-        For iColIdx = 0 To xAdapter.Rows.Count - 1
+        For iRowIdx = 0 To xDataTable.Rows.Count - 1
             ' The VALUES list is rebuilt for every row, and each row runs as its own statement. No
             ' transaction is opened here, so rows are grouped only if a Begin Transaction step was
             ' run on the destination connection.
             sColSkeleton = " VALUES ( "
             ' Fill in the data values....
             For iIndex = 0 To iNumCols - 1
-                vNum = xAdapter.Rows.Item(iColIdx).ItemArray(iIndex)
+                vValue = xDataTable.Rows.Item(iRowIdx).ItemArray(iIndex)
                 ' How each value is written into the SQL text is decided by prepData.
-                sColSkeleton = sColSkeleton & xQuery.prepData(vNum)
+                sColSkeleton = sColSkeleton & xQuery.prepData(vValue)
                 If iIndex < iNumCols - 1 Then
                     sColSkeleton = sColSkeleton + " , "
                 End If
@@ -871,7 +871,7 @@ Public Class rdScriptLoader
                     Exit Function
                 End If
                 ' One progress message is raised per row; the numbering starts at 1.
-                RaiseEvent messageAvailable("Record " & CStr(iColIdx + 1) & " was successfully added to the table.")
+                RaiseEvent messageAvailable("Record " & CStr(iRowIdx + 1) & " was successfully added to the table.")
             Catch xSQLexception As System.Data.SqlClient.SqlException
                 Debug.Write(xSQLexception.Message)
                 MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xSQLexception.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -888,7 +888,7 @@ Public Class rdScriptLoader
                 processCOPY_DATA = False
                 Exit Function
             End Try
-        Next iColIdx
+        Next iRowIdx
 
         ' A source table with no rows inserts nothing and still succeeds.
         processCOPY_DATA = True
@@ -898,8 +898,8 @@ Public Class rdScriptLoader
     Private Function processDROP_TABLE(ByVal iStepNum As Integer) As Boolean
 
         Dim xScriptStep As rdScriptStep
-        Dim sTablename As String
         Dim dbConn As String
+        Dim sTablename As String
         Dim bRet As Boolean
         Dim xDBconn As rdAdoDB.rdDBConn
 
@@ -916,10 +916,9 @@ Public Class rdScriptLoader
             Exit Function
         End If
         ' Get variable and table names... if this fails, then abort.
-        bRet = parseOut2(iStepNum, sTablename, dbConn)
-        ' The first field is the connection variable, which is placed in sTablename, and the
-        ' second field is the table to drop, which is placed in dbConn. For example, "dst,
-        ' old_orders" drops old_orders on the connection named dst.
+        bRet = parseOut2(iStepNum, dbConn, sTablename)
+        ' Fields are: connection variable, table name. For example, "dst, old_orders" drops
+        ' old_orders on the connection named dst.
         If bRet = False Then
             MessageBox.Show(m_xErrorManager.GetString("ERROR_115"), "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processDROP_TABLE = False
@@ -927,11 +926,11 @@ Public Class rdScriptLoader
         End If
 
         ' verify that the connection exists.
-        xDBconn = getDBConnection(sTablename)
+        xDBconn = getDBConnection(dbConn)
         ' An unknown connection variable fails the step before any SQL runs.
         If xDBconn Is Nothing Then
             ' uh-oh, there is a problem. 
-            MessageBox.Show(m_xErrorManager.GetString("ERROR_310") & sTablename, "errorMessages", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(m_xErrorManager.GetString("ERROR_310") & dbConn, "errorMessages", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processDROP_TABLE = False
             Exit Function
         End If
@@ -942,7 +941,7 @@ Public Class rdScriptLoader
         Try
             xQuery = New rdAdoDB.rdQuery
             ' The table name is inserted into the SQL unquoted.
-            bRet = xQuery.executeAction(xDBconn, "DROP TABLE " & dbConn)
+            bRet = xQuery.executeAction(xDBconn, "DROP TABLE " & sTablename)
             If bRet = False Then
                 MessageBox.Show(m_xErrorManager.GetString("ERROR_320"), "errorMessages", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 processDROP_TABLE = False
@@ -1106,7 +1105,7 @@ Public Class rdScriptLoader
         Dim sDBName As String
         Dim sSQLString As String
         Dim dbConn As String
-        Dim bRed As Boolean
+        Dim bRet As Boolean
 
 
         'Check to make sure the step number is within a valid range
@@ -1121,9 +1120,9 @@ Public Class rdScriptLoader
             Exit Function
         End If
         ' Get variable and table names... if this fails, then abort.
-        bRed = parseOut2(iStepNum, dbConn, sDBName)
+        bRet = parseOut2(iStepNum, dbConn, sDBName)
         ' Fields are: connection variable, database name.
-        If bRed = False Then
+        If bRet = False Then
             MessageBox.Show(m_xErrorManager.GetString("ERROR_115"), "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processDROP_DATABASE = False
             Exit Function
@@ -1145,16 +1144,16 @@ Public Class rdScriptLoader
             xQuery = New rdAdoDB.rdQuery
             ' The database name is inserted into the SQL unquoted.
             sSQLString = "DROP DATABASE " & sDBName
-            bRed = xQuery.executeAction(xConn, sSQLString)
-            If bRed = False Then
+            bRet = xQuery.executeAction(xConn, sSQLString)
+            If bRet = False Then
                 MessageBox.Show(m_xErrorManager.GetString("ERROR_320"), "errorMessages", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 processDROP_DATABASE = False
                 Exit Function
             End If
             processDROP_DATABASE = True
         Catch xSQlexception As System.Data.SqlClient.SqlException
-            ' This error number is treated as success, matching the existing comment, so dropping
-            ' a database that is already gone does not stop the script.
+            ' This error number is treated as success, so dropping a database that is already
+            ' gone does not stop the script.
             If (xSQlexception.Number = 3701) Then
                 ' Thrown if the database does not exist
                 ' return success...
@@ -1182,7 +1181,7 @@ Public Class rdScriptLoader
         Dim sDBName As String
         Dim sSQLString As String
         Dim dbConn As String
-        Dim bRed As Boolean
+        Dim bRet As Boolean
 
 
         'Check to make sure the step number is within a valid range
@@ -1197,9 +1196,9 @@ Public Class rdScriptLoader
             Exit Function
         End If
         ' Get variable and table names... if this fails, then abort.
-        bRed = parseOut2(iStepNum, dbConn, sDBName)
+        bRet = parseOut2(iStepNum, dbConn, sDBName)
         ' Fields are: connection variable, database name.
-        If bRed = False Then
+        If bRet = False Then
             MessageBox.Show(m_xErrorManager.GetString("ERROR_115"), "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processCREATE_DATABASE = False
             Exit Function
@@ -1222,8 +1221,8 @@ Public Class rdScriptLoader
             ' There is no existence check, so an existing database raises a provider error and the
             ' step fails.
             sSQLString = "CREATE DATABASE " & sDBName
-            bRed = xQuery.executeAction(xConn, sSQLString)
-            If bRed = False Then
+            bRet = xQuery.executeAction(xConn, sSQLString)
+            If bRet = False Then
                 MessageBox.Show(m_xErrorManager.GetString("ERROR_320"), "errorMessages", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 processCREATE_DATABASE = False
                 Exit Function
@@ -1249,9 +1248,9 @@ Public Class rdScriptLoader
     Private Function processStepIN_XML(ByVal iStepNum As Integer) As Boolean
 
         Dim xScriptStep As rdScriptStep
-        Dim sTablename As String
+        Dim sDBName As String
         Dim sFilename As String
-        Dim sBase As String
+        Dim sTablename As String
         Dim sSQL As String
         Dim sData As String
         Dim sValues As String
@@ -1271,7 +1270,7 @@ Public Class rdScriptLoader
         xScriptStep = CType(m_sScriptSteps.Item(iStepNum), rdScriptStep)
 
         ' Get the database name, table name and the source XML file
-        bRet = parseOut3(iStepNum, sTablename, sBase, sFilename)
+        bRet = parseOut3(iStepNum, sDBName, sTablename, sFilename)
         If bRet = False Then
             MessageBox.Show(m_xErrorManager.GetString("ERROR_115"), "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processStepIN_XML = False
@@ -1279,10 +1278,10 @@ Public Class rdScriptLoader
         End If
 
         ' verify that the connection exists.
-        xDBConn = getDBConnection(sTablename)
+        xDBConn = getDBConnection(sDBName)
         If xDBConn Is Nothing Then
             ' uh-oh, there is a problem. 
-            MessageBox.Show(m_xErrorManager.GetString("ERROR_310") & sTablename, "errorMessages", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(m_xErrorManager.GetString("ERROR_310") & sDBName, "errorMessages", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processStepIN_XML = False
             Exit Function
         End If
@@ -1365,7 +1364,7 @@ Public Class rdScriptLoader
                 End If
             Next lCount
             'Form the insert statement
-            sSQL = "INSERT INTO " & sBase & "(" & sData & ") VALUES (" & sValues & ")"
+            sSQL = "INSERT INTO " & sTablename & "(" & sData & ") VALUES (" & sValues & ")"
             Debug.WriteLine("sMySQL = " & sSQL)
             lPos = lPos + 1
         Loop
@@ -1382,7 +1381,7 @@ Public Class rdScriptLoader
         Dim sDBName As String
         Dim sProgramError As String
         Dim sMsg As String
-        Dim sData As String 'the schema file name
+        Dim sSchemaFile As String 'the schema file name
         Dim sSQL As String
         Dim xWorkTb As DataTable
         Dim xQuery As rdAdoDB.rdQuery
@@ -1438,7 +1437,7 @@ Public Class rdScriptLoader
             bRet = System.IO.File.Exists(sFilename)
             ' The schema is written next to the data file under the data file name with ".xsd"
             ' added. For example, "c:\out\t.xml" gives "c:\out\t.xml.xsd".
-            sData = sFilename & ".xsd"
+            sSchemaFile = sFilename & ".xsd"
             If bRet = True Then
                 sMsg = m_xErrorManager.GetString("MESSAGE_400")
                 ' The default button is No. Only the data file is checked for existence; the
@@ -1446,7 +1445,7 @@ Public Class rdScriptLoader
                 xIprompt = MessageBox.Show(sMsg, "Enterprise Data Manager", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
                 If xIprompt = DialogResult.Yes Then
                     xStream = System.IO.File.CreateText(sFilename)
-                    xStreamSchema = System.IO.File.CreateText(sData)
+                    xStreamSchema = System.IO.File.CreateText(sSchemaFile)
                 Else
                     ' Declining the overwrite counts as success, so the script continues without
                     ' writing anything.
@@ -1455,7 +1454,7 @@ Public Class rdScriptLoader
                 End If
             Else
                 xStream = System.IO.File.CreateText(sFilename)
-                xStreamSchema = System.IO.File.CreateText(sData)
+                xStreamSchema = System.IO.File.CreateText(sSchemaFile)
             End If
         Catch xException As ArgumentException
             If IsNothing(xStream) = False Then xStream.Close()
@@ -1845,9 +1844,9 @@ Public Class rdScriptLoader
                 ' False from the connection leads to the continue-without-transactions question
                 ' below rather than failing the step directly.
                 bRet = xDBConn.rollbackTransaction()
-            Catch xSQLexceptione As System.Data.SqlClient.SqlException
-                Debug.Write(xSQLexceptione.Message)
-                MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xSQLexceptione.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Catch xSQLexception As System.Data.SqlClient.SqlException
+                Debug.Write(xSQLexception.Message)
+                MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xSQLexception.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 processStepROLLBACK_TRANS = False
                 Exit Function
             Catch xOleException As System.Data.OleDb.OleDbException
@@ -1950,9 +1949,9 @@ Public Class rdScriptLoader
                 ' False from the connection leads to the continue-without-transactions question
                 ' below.
                 bRet = xDBConn.commitTransaction
-            Catch xSQLexceptione As System.Data.SqlClient.SqlException
-                Debug.Write(xSQLexceptione.Message)
-                MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xSQLexceptione.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Catch xSQLexception As System.Data.SqlClient.SqlException
+                Debug.Write(xSQLexception.Message)
+                MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xSQLexception.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 processStepCOMMIT_TRANS = False
                 Exit Function
             Catch xOleException As System.Data.OleDb.OleDbException
@@ -2050,9 +2049,9 @@ Public Class rdScriptLoader
                 ' False from the connection leads to the continue-without-transactions question
                 ' below.
                 bRet = xDBConn.beginTransaction()
-            Catch xSQLexceptione As System.Data.SqlClient.SqlException
-                Debug.Write(xSQLexceptione.Message)
-                MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xSQLexceptione.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Catch xSQLexception As System.Data.SqlClient.SqlException
+                Debug.Write(xSQLexception.Message)
+                MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xSQLexception.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 processStepBEGIN_TRANS = False
                 Exit Function
             Catch xOleException As System.Data.OleDb.OleDbException
@@ -2153,9 +2152,9 @@ Public Class rdScriptLoader
                 Exit Function
             End If
             processStepSQL = True
-        Catch xSQLexceptione As System.Data.SqlClient.SqlException
-            Debug.Write(xSQLexceptione.Message)
-            MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xSQLexceptione.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Catch xSQLexception As System.Data.SqlClient.SqlException
+            Debug.Write(xSQLexception.Message)
+            MessageBox.Show(m_xErrorManager.GetString("ERROR_321") & xSQLexception.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processStepSQL = False
         Catch xOleException As System.Data.OleDb.OleDbException
             Debug.Write(xOleException.Message)
@@ -2219,9 +2218,9 @@ Public Class rdScriptLoader
 
         Dim dbType As rdAdoDB.rdDatabaseType
         Dim xStep As rdScriptStep
-        Dim dbconn As String
+        Dim dbConnectString As String
         Dim dbVariableName As String
-        Dim dbName As String
+        Dim dbTypeCode As String
         Dim bRet As Boolean
         Dim bFound As Boolean
         Dim vDbObject As Object
@@ -2239,7 +2238,7 @@ Public Class rdScriptLoader
         End If
 
         ' Get variable and table names... if this fails, then abort.
-        bRet = parseOut3(iStepNum, dbVariableName, dbName, dbconn)
+        bRet = parseOut3(iStepNum, dbVariableName, dbTypeCode, dbConnectString)
         ' Fields are: variable name, database type code, connection string. For example, "src,
         ' MSSQL, <connection string>". Connection strings that use semicolons pass through
         ' unchanged in the third field.
@@ -2260,7 +2259,7 @@ Public Class rdScriptLoader
             ' the code table are never filled, and Trim of Nothing gives an empty string. An empty
             ' type field therefore matches those slots, and since the loop keeps the last match,
             ' dbType becomes 9.
-            If String.Compare(Trim(dbName), Trim(DatabaseCodes(iCount)), True) = 0 Then
+            If String.Compare(Trim(dbTypeCode), Trim(DatabaseCodes(iCount)), True) = 0 Then
                 dbType = iCount
                 bFound = True
             End If
@@ -2268,7 +2267,7 @@ Public Class rdScriptLoader
 
         ' An unknown type code fails the step before any connection is attempted.
         If bFound = False Then
-            MessageBox.Show(m_xErrorManager.GetString("ERROR_130") & dbName, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(m_xErrorManager.GetString("ERROR_130") & dbTypeCode, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
             processStepDBCONN = False
             Exit Function
         End If
@@ -2278,35 +2277,35 @@ Public Class rdScriptLoader
             ' create an instance of the olebb connection object so that we can
             ' separate the data source from the rest of the text, this must be a 
             ' connection to the file...
-            Dim x1 As New System.Data.OleDb.OleDbConnection
-            Dim sStr2 As String 'a string to save off the file name
-            Dim sStr3 As String ' a string used to prompt the user.
+            Dim xOleConn As New System.Data.OleDb.OleDbConnection
+            Dim sDBFile As String 'a string to save off the file name
+            Dim sMsg As String ' a string used to prompt the user.
             Dim xIprompt As DialogResult
             ' The OleDbConnection is used only to parse the connection string and read its Data
             ' Source value as the database file path. It is never opened.
-            x1.ConnectionString = dbconn
-            sStr2 = x1.DataSource
-            x1 = Nothing
+            xOleConn.ConnectionString = dbConnectString
+            sDBFile = xOleConn.DataSource
+            xOleConn = Nothing
             ' Now see if the file exists. if it does, ask whether to overwrite it.
             Try
-                If IO.File.Exists(sStr2) = True Then
-                    sStr3 = m_xErrorManager.GetString("MESSAGE_400")
+                If IO.File.Exists(sDBFile) = True Then
+                    sMsg = m_xErrorManager.GetString("MESSAGE_400")
                     ' Yes replaces the file with the template, No keeps the existing file and
                     ' connects to it, and Cancel fails the step.
-                    xIprompt = MessageBox.Show(sStr3, "Enterprise Data Manager", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
+                    xIprompt = MessageBox.Show(sMsg, "Enterprise Data Manager", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
                     If xIprompt = DialogResult.Yes Then
-                        IO.File.Delete(sStr2)
+                        IO.File.Delete(sDBFile)
                         ' The template file "access_src" is a relative path, so it is resolved
                         ' against the current working directory of the process. Choosing Yes
                         ' replaces the existing database file with a fresh copy of this template.
-                        IO.File.Copy("access_src", sStr2)
+                        IO.File.Copy("access_src", sDBFile)
                     ElseIf xIprompt = DialogResult.Cancel Then
                         processStepDBCONN = False
                         Exit Function
                     End If
                 Else
                     ' The file doesn't exist, so make a copy of it.
-                    IO.File.Copy("access_src", sStr2)
+                    IO.File.Copy("access_src", sDBFile)
                 End If
             Catch xException As System.IO.DirectoryNotFoundException
                 MessageBox.Show(m_xErrorManager.GetString("ERROR_415") & xException.Message, "Enterprise Data Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -2324,7 +2323,7 @@ Public Class rdScriptLoader
         Dim xConnErr As System.ArgumentException
         Try
             vDbObject = New rdAdoDB.rdDBConn
-            bRet = vDbObject.open(dbconn, dbType)
+            bRet = vDbObject.open(dbConnectString, dbType)
             If bRet = False Then
                 MessageBox.Show(m_xErrorManager.GetString("ERROR_200"), "errorMessages", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 processStepDBCONN = False
@@ -2388,8 +2387,8 @@ Public Class rdScriptLoader
                 sMsg = m_xErrorManager.GetString("MESSAGE_400")
                 ' The default button is No. Declining the overwrite returns True without writing
                 ' anything.
-                Dim xI As DialogResult = MessageBox.Show(sMsg, "Enterprise Data Manager", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
-                If xI = DialogResult.Yes Then
+                Dim xIprompt As DialogResult = MessageBox.Show(sMsg, "Enterprise Data Manager", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
+                If xIprompt = DialogResult.Yes Then
                     xStreamOut = System.IO.File.CreateText(sOutputFile)
                 Else
                     Cursor.Current = Cursors.Default
