@@ -1,39 +1,39 @@
 Public Class rdDBTypeConverter
-    Private m_sMSSQLServerDataTypes(22) As String
+    Private m_sMSSQLServerDataTypes(rdMSSQLTypes.iNumEntries) As String
 
     Private m_sDataType(1, 1) As String
 
     Public Sub New()
         Dim index As Integer
         Dim upbound As Integer
-        upbound = 22
+        upbound = rdMSSQLTypes.iNumEntries
         ' Rows are indexed by destination database type and columns by the position of the source
         ' type name, so both tables must keep the same slot order.
-        ReDim m_sDataType(10, upbound)
-        m_sMSSQLServerDataTypes(0) = "bigint"
-        m_sMSSQLServerDataTypes(19) = "binary"
-        m_sMSSQLServerDataTypes(4) = "bit"
-        m_sMSSQLServerDataTypes(13) = "char"
-        m_sMSSQLServerDataTypes(11) = "datetime"
-        m_sMSSQLServerDataTypes(5) = "decimal"
-        m_sMSSQLServerDataTypes(9) = "float"
-        m_sMSSQLServerDataTypes(21) = "image"
-        m_sMSSQLServerDataTypes(1) = "int"
-        m_sMSSQLServerDataTypes(7) = "money"
-        m_sMSSQLServerDataTypes(16) = "nchar"
-        m_sMSSQLServerDataTypes(18) = "ntext"
-        m_sMSSQLServerDataTypes(6) = "numeric"
-        m_sMSSQLServerDataTypes(17) = "nvarchar"
-        m_sMSSQLServerDataTypes(10) = "real"
-        m_sMSSQLServerDataTypes(12) = "smalldatetime"
-        m_sMSSQLServerDataTypes(2) = "smallint"
-        m_sMSSQLServerDataTypes(8) = "smallmoney"
-        m_sMSSQLServerDataTypes(15) = "text"
-        m_sMSSQLServerDataTypes(3) = "tinyint"
-        m_sMSSQLServerDataTypes(20) = "varbinary"
-        m_sMSSQLServerDataTypes(14) = "varchar"
-        For index = 0 To 21
-            m_sDataType(2, index) = m_sMSSQLServerDataTypes(index)
+        ReDim m_sDataType(rdAdoDB.rdDatabaseType.numEntries, upbound)
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_BigInt) = "bigint"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_Binary) = "binary"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_Bit) = "bit"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_Char) = "char"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_Datetime) = "datetime"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_Decimal) = "decimal"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_Float) = "float"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_Image) = "image"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_Int) = "int"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_Money) = "money"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_NChar) = "nchar"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_NText) = "ntext"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_Numeric) = "numeric"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_NVarchar) = "nvarchar"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_Real) = "real"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_SmallDatetime) = "smalldatetime"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_SmallInt) = "smallint"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_Smallmoney) = "smallmoney"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_Text) = "text"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_TinyInt) = "tinyint"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_Varbinary) = "varbinary"
+        m_sMSSQLServerDataTypes(rdMSSQLTypes.ms_Varchar) = "varchar"
+        For index = 0 To rdMSSQLTypes.iNumEntries - 1
+            m_sDataType(rdAdoDB.rdDatabaseType.MSSQLServer, index) = m_sMSSQLServerDataTypes(index)
             m_sDataType(rdAdoDB.rdDatabaseType.MSSQLServer_NET, index) = m_sMSSQLServerDataTypes(index)
         Next index
     End Sub
@@ -51,7 +51,7 @@ Public Class rdDBTypeConverter
         Select Case eSrcDatabaseType
             Case rdAdoDB.rdDatabaseType.MSSQLServer
                 i = 0
-                Do While i <= 21
+                Do While i < rdMSSQLTypes.iNumEntries
                     ' The comparison is case-sensitive, so "INT" finds no match. A Nothing
                     ' sSrcType also finds no match.
                     If String.Compare(sSrcType, m_sMSSQLServerDataTypes(i)) = 0 Then

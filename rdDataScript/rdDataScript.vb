@@ -198,7 +198,7 @@ Public Class rdDataScript
 		Dim xScriptStep As New rdScriptStep
 		
 		xScriptStep.m_iStepNum = 1
-		xScriptStep.m_sCommand = m_xScriptLoader.scriptCommands(0)
+		xScriptStep.m_sCommand = m_xScriptLoader.scriptCommands(rdScriptCommands.rdRemark)
 		xScriptStep.m_sScript = "Blank Step"
 		
 		' In an empty script the new step is always step 1, whatever iStep is.
@@ -351,7 +351,7 @@ Public Class rdDataScript
 		
 		cbCommand.Items.Clear()
 		' The command list is filled from loader commands 0 through 15.
-		For iCt1 = 0 To 15
+		For iCt1 = 0 To rdScriptCommands.rdNumCommands - 1
 			cbCommand.Items.Add(m_xScriptLoader.scriptCommands(iCt1))
 		Next 
 		

@@ -35,7 +35,7 @@ Public Class rdScriptLoader
     ''' text, so changing an entry makes steps saved with the old text stop matching in
     ''' processScript.
     ''' </summary>
-    Private m_sScriptCommandList(16) As String 'the commands in the script
+    Private m_sScriptCommandList(rdScriptCommands.rdNumCommands) As String 'the commands in the script
     Friend m_xErrorManager As System.Resources.ResourceManager
 
     'A list of open database connections
@@ -110,35 +110,35 @@ Public Class rdScriptLoader
 
         ' processScript and each processStep function select commands by these indexes, so the
         ' index of each command text must stay fixed.
-        m_sScriptCommandList(0) = "Remark"
-        m_sScriptCommandList(1) = "Connect"
-        m_sScriptCommandList(2) = "Disconnect"
-        m_sScriptCommandList(3) = "SQL"
-        m_sScriptCommandList(4) = "Begin Transaction"
-        m_sScriptCommandList(5) = "Commit Transaction"
-        m_sScriptCommandList(6) = "Rollback Transaction"
-        m_sScriptCommandList(7) = "Goto"
-        m_sScriptCommandList(8) = "Prompt"
-        m_sScriptCommandList(9) = "Message"
-        m_sScriptCommandList(10) = "Out XML"
-        m_sScriptCommandList(11) = "Create Database"
-        m_sScriptCommandList(12) = "Drop Database"
-        m_sScriptCommandList(13) = "Create Table"
-        m_sScriptCommandList(14) = "Drop Table"
-        m_sScriptCommandList(15) = "Copy Table Data"
+        m_sScriptCommandList(rdScriptCommands.rdRemark) = "Remark"
+        m_sScriptCommandList(rdScriptCommands.rdDBConnect) = "Connect"
+        m_sScriptCommandList(rdScriptCommands.rdDBDisconnect) = "Disconnect"
+        m_sScriptCommandList(rdScriptCommands.rdSQL) = "SQL"
+        m_sScriptCommandList(rdScriptCommands.rdBeginTrans) = "Begin Transaction"
+        m_sScriptCommandList(rdScriptCommands.rdCommitTrans) = "Commit Transaction"
+        m_sScriptCommandList(rdScriptCommands.rdRollbackTrans) = "Rollback Transaction"
+        m_sScriptCommandList(rdScriptCommands.rdGoto) = "Goto"
+        m_sScriptCommandList(rdScriptCommands.rdPrompt) = "Prompt"
+        m_sScriptCommandList(rdScriptCommands.rdMessage) = "Message"
+        m_sScriptCommandList(rdScriptCommands.rdOutXML) = "Out XML"
+        m_sScriptCommandList(rdScriptCommands.rdCreateDatabase) = "Create Database"
+        m_sScriptCommandList(rdScriptCommands.rdDropDatabase) = "Drop Database"
+        m_sScriptCommandList(rdScriptCommands.rdCreateTable) = "Create Table"
+        m_sScriptCommandList(rdScriptCommands.rdDropTable) = "Drop Table"
+        m_sScriptCommandList(rdScriptCommands.rdCopyTableData) = "Copy Table Data"
 
         ' Gives 11 slots (0 to 10). DatabaseCodes relies on slot numbers equalling the
         ' rdDatabaseType values.
-        ReDim m_sDatabaseTypeCode(10)
+        ReDim m_sDatabaseTypeCode(rdAdoDB.rdDatabaseType.numEntries)
         ' Define the codes that represent the database types
-        m_sDatabaseTypeCode(1) = "MSACCESS"  ' (Microsoft Access Database )
-        m_sDatabaseTypeCode(2) = "MSSQL"  ' (Microsoft SQL Server 7.0+ Database )
-        m_sDatabaseTypeCode(3) = "MSSQL65"   ' (Microsoft SQL Server 6.5 Database )
-        m_sDatabaseTypeCode(4) = "MYSQL"    ' MySQL database
-        m_sDatabaseTypeCode(5) = "ORACLE"
-        m_sDatabaseTypeCode(6) = "SYBASE"
-        m_sDatabaseTypeCode(7) = "Unknown SQL Server.NET Provider"
-        m_sDatabaseTypeCode(8) = "OLEDBProvider"
+        m_sDatabaseTypeCode(rdAdoDB.rdDatabaseType.MSAccess) = "MSACCESS"  ' (Microsoft Access Database )
+        m_sDatabaseTypeCode(rdAdoDB.rdDatabaseType.MSSQLServer) = "MSSQL"  ' (Microsoft SQL Server 7.0+ Database )
+        m_sDatabaseTypeCode(rdAdoDB.rdDatabaseType.MSSQLServer65) = "MSSQL65"   ' (Microsoft SQL Server 6.5 Database )
+        m_sDatabaseTypeCode(rdAdoDB.rdDatabaseType.mysql) = "MYSQL"    ' MySQL database
+        m_sDatabaseTypeCode(rdAdoDB.rdDatabaseType.Oracle) = "ORACLE"
+        m_sDatabaseTypeCode(rdAdoDB.rdDatabaseType.Sybase) = "SYBASE"
+        m_sDatabaseTypeCode(rdAdoDB.rdDatabaseType.MSSQLServer_NET) = "Unknown SQL Server.NET Provider"
+        m_sDatabaseTypeCode(rdAdoDB.rdDatabaseType.OLEDB) = "OLEDBProvider"
 
         ' Every error and prompt text is looked up from this resource by keys such as "ERROR_100".
         m_xErrorManager = New System.Resources.ResourceManager("rdDataScript.errorMessages.us", Me.GetType().Assembly)
@@ -603,7 +603,7 @@ Public Class rdScriptLoader
             ' that matches none of them, including the 'REM' written by createNewScript, has no
             ' Case here, so the step passes without any action.
             Select Case xStep.m_sCommand
-                Case m_sScriptCommandList(1) ' (DBCONN) Connect to a specified Database.
+                Case m_sScriptCommandList(rdScriptCommands.rdDBConnect) ' (DBCONN) Connect to a specified Database.
                     bRet = processStepDBCONN(iStep)
                     If bRet = False Then
                         Cursor.Current = Cursors.Default
@@ -615,7 +615,7 @@ Public Class rdScriptLoader
                         processScript = False
                         Exit Function
                     End If
-                Case m_sScriptCommandList(2) ' (DBDISCONNECT) disconnect from a connection
+                Case m_sScriptCommandList(rdScriptCommands.rdDBDisconnect) ' (DBDISCONNECT) disconnect from a connection
                     bRet = processStepDBDISCONNECT(iStep)
                     If bRet = False Then
                         Cursor.Current = Cursors.Default
@@ -623,9 +623,9 @@ Public Class rdScriptLoader
                         processScript = False
                         Exit Function
                     End If
-                Case m_sScriptCommandList(0) ' (REM) This is a remark, do nothing
+                Case m_sScriptCommandList(rdScriptCommands.rdRemark) ' (REM) This is a remark, do nothing
                     'Do nothing
-                Case m_sScriptCommandList(3) ' (SQL) process the SQL command
+                Case m_sScriptCommandList(rdScriptCommands.rdSQL) ' (SQL) process the SQL command
                     bRet = processStepSQL(iStep)
                     If bRet = False Then
                         Cursor.Current = Cursors.Default
@@ -633,7 +633,7 @@ Public Class rdScriptLoader
                         processScript = False
                         Exit Function
                     End If
-                Case m_sScriptCommandList(4) ' (BEGIN_TRANS) Start a transaction
+                Case m_sScriptCommandList(rdScriptCommands.rdBeginTrans) ' (BEGIN_TRANS) Start a transaction
                     bRet = processStepBEGIN_TRANS(iStep)
                     If bRet = False Then
                         Cursor.Current = Cursors.Default
@@ -641,7 +641,7 @@ Public Class rdScriptLoader
                         processScript = False
                         Exit Function
                     End If
-                Case m_sScriptCommandList(5) ' (COMMIT_TRANS) Commit the current transaction on a connection
+                Case m_sScriptCommandList(rdScriptCommands.rdCommitTrans) ' (COMMIT_TRANS) Commit the current transaction on a connection
                     bRet = processStepCOMMIT_TRANS(iStep)
                     If bRet = False Then
                         Cursor.Current = Cursors.Default
@@ -649,7 +649,7 @@ Public Class rdScriptLoader
                         processScript = False
                         Exit Function
                     End If
-                Case m_sScriptCommandList(6) ' (ROLLBACK_TRANS) rollback a transaction
+                Case m_sScriptCommandList(rdScriptCommands.rdRollbackTrans) ' (ROLLBACK_TRANS) rollback a transaction
                     bRet = processStepROLLBACK_TRANS(iStep)
                     If bRet = False Then
                         Cursor.Current = Cursors.Default
@@ -657,7 +657,7 @@ Public Class rdScriptLoader
                         processScript = False
                         Exit Function
                     End If
-                Case m_sScriptCommandList(7) ' (GOTO) Go to a specific step
+                Case m_sScriptCommandList(rdScriptCommands.rdGoto) ' (GOTO) Go to a specific step
                     bRet = processStepGOTO(iStep)
                     If bRet = False Then
                         Cursor.Current = Cursors.Default
@@ -665,7 +665,7 @@ Public Class rdScriptLoader
                         processScript = False
                         Exit Function
                     End If
-                Case m_sScriptCommandList(8) ' (PROMPT) Prompt the user to continue or jump ahead.
+                Case m_sScriptCommandList(rdScriptCommands.rdPrompt) ' (PROMPT) Prompt the user to continue or jump ahead.
                     bRet = processStepPROMPT(iStep)
                     If bRet = False Then
                         Cursor.Current = Cursors.Default
@@ -673,7 +673,7 @@ Public Class rdScriptLoader
                         processScript = False
                         Exit Function
                     End If
-                Case m_sScriptCommandList(9) ' (MESSAGE) Send a message to the user.
+                Case m_sScriptCommandList(rdScriptCommands.rdMessage) ' (MESSAGE) Send a message to the user.
                     bRet = processStepMESSAGE(iStep)
                     If bRet = False Then
                         Cursor.Current = Cursors.Default
@@ -681,7 +681,7 @@ Public Class rdScriptLoader
                         processScript = False
                         Exit Function
                     End If
-                Case m_sScriptCommandList(10) ' (OUT_XML) Write a table to an XML file
+                Case m_sScriptCommandList(rdScriptCommands.rdOutXML) ' (OUT_XML) Write a table to an XML file
                     bRet = processStepOUT_XML(iStep)
                     If bRet = False Then
                         Cursor.Current = Cursors.Default
@@ -689,7 +689,7 @@ Public Class rdScriptLoader
                         processScript = False
                         Exit Function
                     End If
-                Case m_sScriptCommandList(11) ' (CREATE_DATABASE) Create a new database
+                Case m_sScriptCommandList(rdScriptCommands.rdCreateDatabase) ' (CREATE_DATABASE) Create a new database
                     bRet = processCREATE_DATABASE(iStep)
                     If bRet = False Then
                         Cursor.Current = Cursors.Default
@@ -697,7 +697,7 @@ Public Class rdScriptLoader
                         processScript = False
                         Exit Function
                     End If
-                Case m_sScriptCommandList(12) ' (DROP_DATABASE) drop a database
+                Case m_sScriptCommandList(rdScriptCommands.rdDropDatabase) ' (DROP_DATABASE) drop a database
                     bRet = processDROP_DATABASE(iStep)
                     If bRet = False Then
                         Cursor.Current = Cursors.Default
@@ -705,7 +705,7 @@ Public Class rdScriptLoader
                         processScript = False
                         Exit Function
                     End If
-                Case m_sScriptCommandList(13) ' (CREATE_TABLE) create a table in a database
+                Case m_sScriptCommandList(rdScriptCommands.rdCreateTable) ' (CREATE_TABLE) create a table in a database
                     bRet = processCREATE_TABLE(iStep)
                     If bRet = False Then
                         Cursor.Current = Cursors.Default
@@ -713,7 +713,7 @@ Public Class rdScriptLoader
                         processScript = False
                         Exit Function
                     End If
-                Case m_sScriptCommandList(14) ' (DROP_TABLE) drop a table in a database
+                Case m_sScriptCommandList(rdScriptCommands.rdDropTable) ' (DROP_TABLE) drop a table in a database
                     bRet = processDROP_TABLE(iStep)
                     If bRet = False Then
                         Cursor.Current = Cursors.Default
@@ -721,7 +721,7 @@ Public Class rdScriptLoader
                         processScript = False
                         Exit Function
                     End If
-                Case m_sScriptCommandList(15) ' (COPY_DATA) copy data from one database to another
+                Case m_sScriptCommandList(rdScriptCommands.rdCopyTableData) ' (COPY_DATA) copy data from one database to another
                     bRet = processCOPY_DATA(iStep)
                     If bRet = False Then
                         Cursor.Current = Cursors.Default
@@ -779,7 +779,7 @@ Public Class rdScriptLoader
             Exit Function
         End If
         xScriptStep = CType(m_sScriptSteps.Item(iStepNum), rdScriptStep)
-        If xScriptStep.m_sCommand <> m_sScriptCommandList(15) Then
+        If xScriptStep.m_sCommand <> m_sScriptCommandList(rdScriptCommands.rdCopyTableData) Then
             processCOPY_DATA = False
             Exit Function
         End If
@@ -911,7 +911,7 @@ Public Class rdScriptLoader
             Exit Function
         End If
         xScriptStep = CType(m_sScriptSteps.Item(iStepNum), rdScriptStep)
-        If xScriptStep.m_sCommand <> m_sScriptCommandList(14) Then
+        If xScriptStep.m_sCommand <> m_sScriptCommandList(rdScriptCommands.rdDropTable) Then
             processDROP_TABLE = False
             Exit Function
         End If
@@ -1012,7 +1012,7 @@ Public Class rdScriptLoader
             Exit Function
         End If
         xScriptStep = CType(m_sScriptSteps.Item(iStepNum), rdScriptStep)
-        If xScriptStep.m_sCommand <> m_sScriptCommandList(13) Then
+        If xScriptStep.m_sCommand <> m_sScriptCommandList(rdScriptCommands.rdCreateTable) Then
             processCREATE_TABLE = False
             Exit Function
         End If
@@ -1115,7 +1115,7 @@ Public Class rdScriptLoader
             Exit Function
         End If
         xScriptStep = CType(m_sScriptSteps.Item(iStepNum), rdScriptStep)
-        If xScriptStep.m_sCommand <> m_sScriptCommandList(12) Then
+        If xScriptStep.m_sCommand <> m_sScriptCommandList(rdScriptCommands.rdDropDatabase) Then
             processDROP_DATABASE = False
             Exit Function
         End If
@@ -1191,7 +1191,7 @@ Public Class rdScriptLoader
             Exit Function
         End If
         xScriptStep = CType(m_sScriptSteps.Item(iStepNum), rdScriptStep)
-        If xScriptStep.m_sCommand <> m_sScriptCommandList(11) Then
+        If xScriptStep.m_sCommand <> m_sScriptCommandList(rdScriptCommands.rdCreateDatabase) Then
             processCREATE_DATABASE = False
             Exit Function
         End If
@@ -1409,7 +1409,7 @@ Public Class rdScriptLoader
         End If
         xScriptStep = CType(m_sScriptSteps.Item(iStepNum), rdScriptStep)
 
-        If xScriptStep.m_sCommand <> m_sScriptCommandList(10) Then
+        If xScriptStep.m_sCommand <> m_sScriptCommandList(rdScriptCommands.rdOutXML) Then
             processStepOUT_XML = False
             Exit Function
         End If
@@ -1654,7 +1654,7 @@ Public Class rdScriptLoader
             Exit Function
         End If
         xScriptStep = CType(m_sScriptSteps.Item(iStepNum), rdScriptStep)
-        If xScriptStep.m_sCommand <> m_sScriptCommandList(9) Then
+        If xScriptStep.m_sCommand <> m_sScriptCommandList(rdScriptCommands.rdMessage) Then
             processStepMESSAGE = False
             Exit Function
         End If
@@ -1694,7 +1694,7 @@ Public Class rdScriptLoader
             Exit Function
         End If
         xScriptStep = CType(m_sScriptSteps.Item(iStepNum), rdScriptStep)
-        If xScriptStep.m_sCommand <> m_sScriptCommandList(8) Then
+        If xScriptStep.m_sCommand <> m_sScriptCommandList(rdScriptCommands.rdPrompt) Then
             processStepPROMPT = False
             Exit Function
         End If
@@ -1762,7 +1762,7 @@ Public Class rdScriptLoader
             Exit Function
         End If
         xScriptStep = CType(m_sScriptSteps.Item(iStepNum), rdScriptStep)
-        If xScriptStep.m_sCommand <> m_sScriptCommandList(7) Then
+        If xScriptStep.m_sCommand <> m_sScriptCommandList(rdScriptCommands.rdGoto) Then
             processStepGOTO = False
             Exit Function
         End If
@@ -1808,7 +1808,7 @@ Public Class rdScriptLoader
             Exit Function
         End If
         xStep = CType(m_sScriptSteps.Item(iStepNum), rdScriptStep)
-        If xStep.m_sCommand <> m_sScriptCommandList(6) Then
+        If xStep.m_sCommand <> m_sScriptCommandList(rdScriptCommands.rdRollbackTrans) Then
             processStepROLLBACK_TRANS = False
             Exit Function
         End If
@@ -1915,7 +1915,7 @@ Public Class rdScriptLoader
             Exit Function
         End If
         xStep = CType(m_sScriptSteps.Item(iStepNum), rdScriptStep)
-        If xStep.m_sCommand <> m_sScriptCommandList(5) Then
+        If xStep.m_sCommand <> m_sScriptCommandList(rdScriptCommands.rdCommitTrans) Then
             processStepCOMMIT_TRANS = False
             Exit Function
         End If
@@ -2017,7 +2017,7 @@ Public Class rdScriptLoader
             Exit Function
         End If
         xStep = CType(m_sScriptSteps.Item(iStepNum), rdScriptStep)
-        If xStep.m_sCommand <> m_sScriptCommandList(4) Then
+        If xStep.m_sCommand <> m_sScriptCommandList(rdScriptCommands.rdBeginTrans) Then
             processStepBEGIN_TRANS = False
             Exit Function
         End If
@@ -2115,7 +2115,7 @@ Public Class rdScriptLoader
             Exit Function
         End If
         xStep = CType(m_sScriptSteps.Item(iStepNum), rdScriptStep)
-        If xStep.m_sCommand <> m_sScriptCommandList(3) Then
+        If xStep.m_sCommand <> m_sScriptCommandList(rdScriptCommands.rdSQL) Then
             processStepSQL = False
             Exit Function
         End If
@@ -2180,7 +2180,7 @@ Public Class rdScriptLoader
             Exit Function
         End If
         xStep = CType(m_sScriptSteps.Item(iStepNum), rdScriptStep)
-        If xStep.m_sCommand <> m_sScriptCommandList(2) Then
+        If xStep.m_sCommand <> m_sScriptCommandList(rdScriptCommands.rdDBDisconnect) Then
             processStepDBDISCONNECT = False
             Exit Function
         End If
@@ -2232,7 +2232,7 @@ Public Class rdScriptLoader
             Exit Function
         End If
         xStep = CType(m_sScriptSteps.Item(iStepNum), rdScriptStep)
-        If xStep.m_sCommand <> m_sScriptCommandList(1) Then
+        If xStep.m_sCommand <> m_sScriptCommandList(rdScriptCommands.rdDBConnect) Then
             processStepDBCONN = False
             Exit Function
         End If
@@ -2254,7 +2254,7 @@ Public Class rdScriptLoader
 
         bFound = False
         ' Indexes 0 to 9 are compared against the code table, so slot 10 is never tested.
-        For iCount = 0 To 9
+        For iCount = 0 To rdAdoDB.rdDatabaseType.UNKNOWN
             ' Type codes are matched after trimming and without regard to case. Slots 0 and 9 of
             ' the code table are never filled, and Trim of Nothing gives an empty string. An empty
             ' type field therefore matches those slots, and since the loop keeps the last match,
