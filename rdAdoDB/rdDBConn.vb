@@ -234,11 +234,11 @@ Public Class rdDBConn
     Public Function createSQLCommand(ByVal sMySQL As String) As Object
 
         ' connection must be open to do anything.. and we should always have one
-        Dim xOleConnType As Object
-        Dim xSQLConnType As Object
+        Dim sOleConnType As String
+        Dim sSQLConnType As String
 
-        xOleConnType = New String("System.Data.OleDb.OleDbConnection")
-        xSQLConnType = New String("System.Data.SQLClient.SQLConnection")
+        sOleConnType = "System.Data.OleDb.OleDbConnection"
+        sSQLConnType = "System.Data.SQLClient.SQLConnection"
 
         Dim sThisType As String
 
@@ -250,12 +250,12 @@ Public Class rdDBConn
 
             ' Matches on the full type name, ignoring case. Any connection that is neither OleDb
             ' nor SqlClient gets an ODBC command.
-            If String.Compare(sThisType.ToUpper(), xOleConnType.ToUpper()) = 0 Then
+            If String.Compare(sThisType.ToUpper(), sOleConnType.ToUpper()) = 0 Then
                 ' Ole command
                 createSQLCommand = New OleDbCommand(sMySQL)
                 createSQLCommand.Connection = m_xConn
                 Return (createSQLCommand)
-            ElseIf String.Compare(sThisType.ToUpper(), xSQLConnType.ToUpper()) = 0 Then
+            ElseIf String.Compare(sThisType.ToUpper(), sSQLConnType.ToUpper()) = 0 Then
                 ' SQL command
                 createSQLCommand = New SqlCommand(sMySQL)
                 createSQLCommand.Connection = m_xConn
@@ -299,11 +299,11 @@ Public Class rdDBConn
     ''' </summary>
     Public Function createDataAdapter(ByVal sMySQL As String) As Object
         'a wrapper function to open a new data adapter to the string 
-        Dim xOleConnType As Object
-        Dim xSQLConnType As Object
+        Dim sOleConnType As String
+        Dim sSQLConnType As String
 
-        xOleConnType = New String("System.Data.OleDb.OleDbConnection")
-        xSQLConnType = New String("System.Data.SQLClient.SQLConnection")
+        sOleConnType = "System.Data.OleDb.OleDbConnection"
+        sSQLConnType = "System.Data.SQLClient.SQLConnection"
 
         Dim sThisType As String
 
@@ -314,14 +314,14 @@ Public Class rdDBConn
             sThisType = m_xConn.GetType().ToString()
 
             ' Chooses the adapter by the same type-name test that createSQLCommand uses.
-            If String.Compare(sThisType.ToUpper(), xOleConnType.ToUpper()) = 0 Then
+            If String.Compare(sThisType.ToUpper(), sOleConnType.ToUpper()) = 0 Then
                 Dim myConn As OleDbConnection
 
                 myConn = m_xConn
                 ' Ole command
                 createDataAdapter = New OleDbDataAdapter(sMySQL, myConn)
 
-            ElseIf String.Compare(sThisType.ToUpper(), xSQLConnType.ToUpper()) = 0 Then
+            ElseIf String.Compare(sThisType.ToUpper(), sSQLConnType.ToUpper()) = 0 Then
                 ' SQL command
 
                 Dim myConn As SqlConnection

@@ -78,18 +78,18 @@ Public Class rdQuery
            Optional ByRef xSchema As rdQuerySchema = Nothing) As Boolean
 
         Dim cmdSQL As Object
-        Dim OleDb As Object = "System.Data.OleDb.OleDbConnection"
-        Dim SqlClient As Object = "System.Data.SQLClient.SQLConnection"
-        Dim xType As String
+        Dim sOleConnType As String = "System.Data.OleDb.OleDbConnection"
+        Dim sSQLConnType As String = "System.Data.SQLClient.SQLConnection"
+        Dim sThisType As String
 
         System.Diagnostics.Debug.Write(xConn.m_xConn.GetType().ToString())
 
         Try
-            xType = xConn.m_xConn.GetType().ToString()
+            sThisType = xConn.m_xConn.GetType().ToString()
 
-            If String.Compare(xType.ToUpper(), OleDb.ToUpper()) = 0 Then
+            If String.Compare(sThisType.ToUpper(), sOleConnType.ToUpper()) = 0 Then
                 cmdSQL = New OleDbCommand(sMySQL)
-            ElseIf String.Compare(xType.ToUpper(), SqlClient.ToUpper()) = 0 Then
+            ElseIf String.Compare(sThisType.ToUpper(), sSQLConnType.ToUpper()) = 0 Then
                 cmdSQL = New SqlCommand(sMySQL)
             Else
                 cmdSQL = New OdbcCommand(sMySQL)
@@ -131,18 +131,18 @@ Public Class rdQuery
         Dim iRecordsAffected As Integer
 
         Dim cmdSQL As Object
-        Dim OleDb As Object = "System.Data.OleDb.OleDbConnection"
-        Dim SqlClient As Object = "System.Data.SQLClient.SQLConnection"
-        Dim xType As String
+        Dim sOleConnType As String = "System.Data.OleDb.OleDbConnection"
+        Dim sSQLConnType As String = "System.Data.SQLClient.SQLConnection"
+        Dim sThisType As String
 
         System.Diagnostics.Debug.Write(xConn.m_xConn.GetType().ToString())
 
         Try
-            xType = xConn.m_xConn.GetType().ToString()
+            sThisType = xConn.m_xConn.GetType().ToString()
 
-            If String.Compare(xType.ToUpper(), OleDb.ToUpper()) = 0 Then
+            If String.Compare(sThisType.ToUpper(), sOleConnType.ToUpper()) = 0 Then
                 cmdSQL = New OleDbCommand(sMySQL)
-            ElseIf String.Compare(xType.ToUpper(), SqlClient.ToUpper()) = 0 Then
+            ElseIf String.Compare(sThisType.ToUpper(), sSQLConnType.ToUpper()) = 0 Then
                 cmdSQL = New SqlCommand(sMySQL)
             Else
                 cmdSQL = New OdbcCommand(sMySQL)

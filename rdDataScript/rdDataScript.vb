@@ -10,7 +10,7 @@ Public Class rdDataScript
 	Private WithEvents m_xScriptLoader As rdScriptLoader
 	Dim m_sManagementConnectString As String
 	Dim m_eManagementDatabaseType As rdAdoDB.rdDatabaseType
-	Dim m_xDBConn As Object
+	Dim m_xDBConn As rdAdoDB.rdDBConn
 	
 	Friend m_xMessageLog As rdMessageFileLog
 	
@@ -88,9 +88,9 @@ Public Class rdDataScript
 	''' <summary>
 	''' CInt rounds halves to even. For example, 50% of 3 gives 2 and 50% of 5 gives 2.
 	''' </summary>
-	Private Function getPercoentOf(ByVal iLength As Integer, ByVal iPercent As Integer) As Integer
-		getPercoentOf = CInt(iLength * (iPercent / 100))
-		Debug.WriteLine("" & CStr(iPercent) & "% of " & CStr(iLength) & " = " & CStr(getPercoentOf))
+	Private Function getPercentOf(ByVal iLength As Integer, ByVal iPercent As Integer) As Integer
+		getPercentOf = CInt(iLength * (iPercent / 100))
+		Debug.WriteLine("" & CStr(iPercent) & "% of " & CStr(iLength) & " = " & CStr(getPercentOf))
 	End Function
 	
 	Private Function hasChanged(ByVal iScriptStep As Integer) As Boolean
@@ -234,7 +234,7 @@ Public Class rdDataScript
 			bResult = m_xDBConn.open(m_sManagementConnectString, m_eManagementDatabaseType)
 		End If
 		
-		bResult = m_xScriptLoader.loadScript(CType(m_xDBConn, rdAdoDB.rdDBConn), sScriptName)
+		bResult = m_xScriptLoader.loadScript(m_xDBConn, sScriptName)
 		If bResult = True Then
 			currentScript = sScriptName
 			displayStep(1)
@@ -249,7 +249,7 @@ Public Class rdDataScript
 			m_xDBConn.open(m_sManagementConnectString, m_eManagementDatabaseType)
 		End If
 		
-		If Not (m_xScriptLoader.loadScriptList(CType(m_xDBConn, rdAdoDB.rdDBConn))) Then
+		If Not (m_xScriptLoader.loadScriptList(m_xDBConn)) Then
 			Exit Function
 		End If
 		loadScriptList = True
@@ -263,7 +263,7 @@ Public Class rdDataScript
 		vbAns = MessageBox.Show(sMsg, "rdDataScript", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
 		
 		If vbAns = DialogResult.Yes Then
-			If m_xScriptLoader.deleteScript(CType(m_xDBConn, rdAdoDB.rdDBConn), m_sCurrentScriptName) = False Then
+			If m_xScriptLoader.deleteScript(m_xDBConn, m_sCurrentScriptName) = False Then
 				deleteCurrentScript = False
 			Else
 				deleteCurrentScript = True
@@ -276,7 +276,7 @@ Public Class rdDataScript
 	End Function
 	
 	Public Function createNewScript(ByVal sScriptName As String) As Boolean
-		createNewScript = m_xScriptLoader.createNewScript(CType(m_xDBConn, rdAdoDB.rdDBConn), sScriptName)
+		createNewScript = m_xScriptLoader.createNewScript(m_xDBConn, sScriptName)
 	End Function
 	
 	Private Sub moveFirst()
@@ -328,7 +328,7 @@ Public Class rdDataScript
 			m_sCurrentScriptName = m_xScriptLoader.scriptName
 			' An imported script takes its name from the file and is saved to the database at
 			' once. Step 1 is shown only if the save succeeds.
-			bResult = m_xScriptLoader.saveScript(CType(m_xDBConn, rdAdoDB.rdDBConn), m_sCurrentScriptName)
+			bResult = m_xScriptLoader.saveScript(m_xDBConn, m_sCurrentScriptName)
 			If bResult = True Then
 				displayStep(1)
 				importScript = True
@@ -404,7 +404,7 @@ Public Class rdDataScript
 				If hasChanged(m_iCurrentScriptStep) Then
 					m_xScriptLoader.updateScriptStep(m_iCurrentScriptStep, Trim(cbCommand.Text), Trim(tbScript.Text))
 				End If
-				m_xScriptLoader.saveScript(CType(m_xDBConn, rdAdoDB.rdDBConn), m_sCurrentScriptName)
+				m_xScriptLoader.saveScript(m_xDBConn, m_sCurrentScriptName)
 				displayStep(m_iCurrentScriptStep)
 			Case 14
 				If hasChanged(m_iCurrentScriptStep) Then
@@ -468,7 +468,7 @@ Public Class rdDataScript
 	Sub messageAvailable(ByVal sMessage As String) Handles m_xScriptLoader.messageAvailable
 		' Each message replaces the previous one. Refresh repaints immediately so progress
 		' shows while a script runs on the UI thread.
-		tbMsg.Text = CStr(sMessage)
+		tbMsg.Text = sMessage
 		tbMsg.Refresh()
 	End Sub
 	

@@ -302,7 +302,7 @@ Public Class rdScriptLoader
         xQuery = New rdAdoDB.rdQuery
         xQuery.execute(xConn, sSQL, xRecordset, xSchema)
 
-        bRet = CBool(xRecordset.Read)
+        bRet = xRecordset.Read
         If bRet = True Then
             ' as scripts are found, add them to the script list
             Do While (bRet = True)
@@ -348,7 +348,7 @@ Public Class rdScriptLoader
 
         iColCount = xSchema.getNumCols
 
-        bRet = CBool(xRecordset.read)
+        bRet = xRecordset.read
         If bRet = True Then
             ' The list is emptied in place rather than replaced, so references handed out by
             ' scriptList stay current.

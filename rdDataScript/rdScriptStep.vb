@@ -1,5 +1,3 @@
-Imports System.Data.Common
-
 ''' <summary>
 ''' Plain field holder; nothing here validates, orders or deduplicates step numbers.
 ''' </summary>

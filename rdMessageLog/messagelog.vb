@@ -68,8 +68,7 @@ Public Class rdMessageLog
     ' level Warning (8), Error (10) and Warning are kept and Message (6) is dropped. The unset
     ' default is 0, which keeps everything.
     If eLogLevel >= m_eLogLevel Then
-      Dim xLog As Object = New rdMessageLogEntry(sMsg, eLogLevel)
-      m_xMessages.Add(xLog)
+      m_xMessages.Add(New rdMessageLogEntry(sMsg, eLogLevel))
     End If
   End Sub
   
