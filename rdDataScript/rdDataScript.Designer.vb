@@ -30,10 +30,10 @@ Option Explicit On
     Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
     Friend WithEvents imgCommandButtons As System.Windows.Forms.ImageList
     Friend WithEvents ToolBarButton1 As System.Windows.Forms.ToolBarButton
-    Friend WithEvents toolBrnAdd As System.Windows.Forms.ToolBarButton
+    Friend WithEvents toolBtnAdd As System.Windows.Forms.ToolBarButton
     Friend WithEvents ColorDialog1 As System.Windows.Forms.ColorDialog
     Friend WithEvents ToolBarButton3 As System.Windows.Forms.ToolBarButton
-    Friend WithEvents tooBtnSave As System.Windows.Forms.ToolBarButton
+    Friend WithEvents toolBtnSave As System.Windows.Forms.ToolBarButton
     Friend WithEvents ToolBarButton2 As System.Windows.Forms.ToolBarButton
     Friend WithEvents toolBtnDelete As System.Windows.Forms.ToolBarButton
     Friend WithEvents lblScript As System.Windows.Forms.Label
@@ -60,11 +60,11 @@ Option Explicit On
         Me.ToolBarButton7 = New System.Windows.Forms.ToolBarButton
         Me.toolBtnLast = New System.Windows.Forms.ToolBarButton
         Me.ToolBarButton1 = New System.Windows.Forms.ToolBarButton
-        Me.toolBrnAdd = New System.Windows.Forms.ToolBarButton
+        Me.toolBtnAdd = New System.Windows.Forms.ToolBarButton
         Me.ToolBarButton3 = New System.Windows.Forms.ToolBarButton
         Me.toolBtnDelete = New System.Windows.Forms.ToolBarButton
         Me.ToolBarButton2 = New System.Windows.Forms.ToolBarButton
-        Me.tooBtnSave = New System.Windows.Forms.ToolBarButton
+        Me.toolBtnSave = New System.Windows.Forms.ToolBarButton
         Me.ToolBarButton4 = New System.Windows.Forms.ToolBarButton
         Me.toolExecute = New System.Windows.Forms.ToolBarButton
         Me.imgCommandButtons = New System.Windows.Forms.ImageList(Me.components)
@@ -107,7 +107,7 @@ Option Explicit On
         '
         'toolBar
         '
-        Me.toolBar.Buttons.AddRange(New System.Windows.Forms.ToolBarButton() {Me.toolBtnFirst, Me.ToolBarButton5, Me.toolBtnPrev, Me.ToolBarButton6, Me.toolBtnNext, Me.ToolBarButton7, Me.toolBtnLast, Me.ToolBarButton1, Me.toolBrnAdd, Me.ToolBarButton3, Me.toolBtnDelete, Me.ToolBarButton2, Me.tooBtnSave, Me.ToolBarButton4, Me.toolExecute})
+        Me.toolBar.Buttons.AddRange(New System.Windows.Forms.ToolBarButton() {Me.toolBtnFirst, Me.ToolBarButton5, Me.toolBtnPrev, Me.ToolBarButton6, Me.toolBtnNext, Me.ToolBarButton7, Me.toolBtnLast, Me.ToolBarButton1, Me.toolBtnAdd, Me.ToolBarButton3, Me.toolBtnDelete, Me.ToolBarButton2, Me.toolBtnSave, Me.ToolBarButton4, Me.toolExecute})
         Me.toolBar.ButtonSize = New System.Drawing.Size(32, 32)
         Me.toolBar.DropDownArrows = True
         Me.toolBar.Enabled = False
@@ -153,10 +153,10 @@ Option Explicit On
         '
         Me.ToolBarButton1.Style = System.Windows.Forms.ToolBarButtonStyle.Separator
         '
-        'toolBrnAdd
+        'toolBtnAdd
         '
-        Me.toolBrnAdd.ImageIndex = 4
-        Me.toolBrnAdd.ToolTipText = "Insert Step "
+        Me.toolBtnAdd.ImageIndex = 4
+        Me.toolBtnAdd.ToolTipText = "Insert Step "
         '
         'ToolBarButton3
         '
@@ -171,10 +171,10 @@ Option Explicit On
         '
         Me.ToolBarButton2.Style = System.Windows.Forms.ToolBarButtonStyle.Separator
         '
-        'tooBtnSave
+        'toolBtnSave
         '
-        Me.tooBtnSave.ImageIndex = 6
-        Me.tooBtnSave.ToolTipText = "Save Script"
+        Me.toolBtnSave.ImageIndex = 6
+        Me.toolBtnSave.ToolTipText = "Save Script"
         '
         'ToolBarButton4
         '
